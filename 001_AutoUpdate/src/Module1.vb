@@ -1,0 +1,237 @@
+Imports System.Threading
+Imports System.IO
+Module Module1
+
+    Sub main()
+        Dim output As String = Command()
+        Dim args() As String = Environment.GetCommandLineArgs
+        ' With two or more arguments, the first is the order and the second the process names to
+        ' kill. Otherwise the whole raw command line is the order, prefixed with "-", so "r"
+        ' becomes "-r" and an empty line becomes "-".
+        If args.Length > 2 Then
+            Call AutoUpdate(args(1), args(2))
+        Else
+            If output.StartsWith("-") = False Then output = "-" & output
+            Call AutoUpdate(output, "")
+        End If
+
+    End Sub
+
+    Sub AutoUpdate(ByVal Order As String, ByVal KillName As String)
+        Dim rootPath As String = My.Application.Info.DirectoryPath
+        For Each tmpfile As String In My.Computer.FileSystem.GetFiles(Application.StartupPath, FileIO.SearchOption.SearchTopLevelOnly, "*.exe")
+            tmpfile = Path.GetFileNameWithoutExtension(tmpfile)
+            If tmpfile.IndexOf(My.Application.Info.AssemblyName) = -1 Then KillName += tmpfile
+        Next
+
+        ' Progress balloons show only for exactly "-r". Error balloons show for any non-empty
+        ' order, including "-".
+        If Order = "-r" Then Form1.NotifyIcon1.ShowBalloonTip(5000, "更新进度", "开始更新", ToolTipIcon.Info)
+
+        Thread.Sleep(2000)
+        Try
+            Dim i As Integer
+
+            If Order = "-r" Then Form1.NotifyIcon1.ShowBalloonTip(5000, "更新进度", "正在终止软件运行", ToolTipIcon.Info)
+            For Each p As Process In Process.GetProcesses
+                If KillName.IndexOf(p.ProcessName) > -1 Then
+                    Try
+                        p.Kill()
+                        Thread.Sleep(500)
+                    Catch ex As Exception
+
+                    End Try
+                End If
+            Next
+            ' Wait after the kills so the stopped processes can let go of their files before the
+            ' moves below.
+            Thread.Sleep(1000)
+
+            If Order = "-r" Then Form1.NotifyIcon1.ShowBalloonTip(5000, "更新进度", "替换更新文件", ToolTipIcon.Info)
+
+            For Each tmpfile2 As String In My.Computer.FileSystem.GetFiles(rootPath & "\update", FileIO.SearchOption.SearchTopLevelOnly)
+                i = 0
+                ' Each item gets at most three attempts, 500 ms apart. Success sets i to 0 and
+                ' ends the loop. After the third failure the item is skipped and the next one is
+                ' tried.
+                Do
+                    Try
+                        My.Computer.FileSystem.MoveFile(tmpfile2, tmpfile2.Replace("\update\", "\"), True)
+                        i = 0
+                    Catch ex As Exception
+                        Thread.Sleep(500)
+                        i += 1
+                    End Try
+                    If i > 2 Then
+                        If Order <> "" Then Form1.NotifyIcon1.ShowBalloonTip(5000, "更新进度", "复制文件出错", ToolTipIcon.Error)
+                        Thread.Sleep(500)
+                    End If
+                Loop Until i = 0 Or i > 2
+
+            Next
+
+
+            i = 0
+            For Each tmpdir In My.Computer.FileSystem.GetDirectories(rootPath & "\update", FileIO.SearchOption.SearchTopLevelOnly)
+                i = 0
+                Do
+                    Try
+                        My.Computer.FileSystem.MoveDirectory(tmpdir, tmpdir.Replace("\update\", "\"), True)
+                        i = 0
+                    Catch ex As Exception
+                        Thread.Sleep(500)
+                        i += 1
+                    End Try
+                    If i > 2 Then
+                        If Order <> "" Then Form1.NotifyIcon1.ShowBalloonTip(5000, "更新进度", "复制文件出错", ToolTipIcon.Error)
+                        Thread.Sleep(500)
+                    End If
+                Loop Until i = 0 Or i > 2
+            Next
+
+
+            Dim FList As New List(Of FileVersionInfo)
+            If Order = "-r" Then
+                Form1.NotifyIcon1.ShowBalloonTip(5000, "更新进度", "处理更改...", ToolTipIcon.Info)
+                Thread.Sleep(500)
+            End If
+            For Each tmpfile4 As String In My.Computer.FileSystem.GetFiles(rootPath, FileIO.SearchOption.SearchTopLevelOnly, "*.exe")
+                Dim o As FileVersionInfo = FileVersionInfo.GetVersionInfo(tmpfile4)
+                If o.InternalName = "神圣计划.exe" Or o.InternalName = "少女计划客户端.exe" Or o.InternalName = "神圣计划客户端.exe" Then
+                    FList.Add(o)
+                End If
+
+            Next
+
+
+            ' The executable whose InternalName is the first of the three names always sorts
+            ' first. The others sort by version digits with the dots removed. For example, 1.2.10
+            ' gives 1210 and beats 1.3.0, which gives 130.
+            FList.Sort(AddressOf SortExe)
+
+            If FList.Count > 0 Then
+                If Order = "-r" Then
+                    Form1.NotifyIcon1.ShowBalloonTip(5000, "更新进度", "删除旧文件...", ToolTipIcon.Info)
+                End If
+                ' Index 0 is kept as the newest. Every other candidate is deleted, and delete
+                ' failures are ignored.
+                For i1 As Integer = 1 To FList.Count - 1
+                    Try
+                        My.Computer.FileSystem.DeleteFile(FList(i1).FileName)
+                    Catch ex As Exception
+
+                    End Try
+                Next
+
+                Try
+                    If Order = "-r" Then Form1.NotifyIcon1.ShowBalloonTip(5000, "更新进度", "处理更改...", ToolTipIcon.Info)
+                    Dim Paat As String = Shortcut.GetDeskTopPath()
+                    ' The desktop is searched at depth 1, top level only. The later folders use
+                    ' depth 2, which recurses through every subfolder because deep is passed on
+                    ' unchanged.
+                    Call ChangeShortCut(Paat, FList(0).FileName, 1)
+                Catch ex As Exception
+
+                End Try
+
+                Try
+                    If Order = "-r" Then Form1.NotifyIcon1.ShowBalloonTip(5000, "更新进度", "处理更改...", ToolTipIcon.Info)
+                    Dim Paat As String = Shortcut.SHGetFolderPath(25)
+                    Call ChangeShortCut(Paat, FList(0).FileName, 2)
+                Catch ex As Exception
+
+                End Try
+                Try
+                    If Order = "-r" Then Form1.NotifyIcon1.ShowBalloonTip(5000, "更新进度", "处理更改...", ToolTipIcon.Info)
+                    Dim Paat As String = Shortcut.SHGetFolderPath(23)
+                    Call ChangeShortCut(Paat, FList(0).FileName, 2)
+
+                Catch ex As Exception
+
+                End Try
+                Try
+                    If Order = "-r" Then Form1.NotifyIcon1.ShowBalloonTip(5000, "更新进度", "处理更改...", ToolTipIcon.Info)
+                    Dim Paat As String = Shortcut.SHGetFolderPath(22)
+                    Call ChangeShortCut(Paat, FList(0).FileName, 2)
+
+                Catch ex As Exception
+
+                End Try
+
+            End If
+
+
+            If Order = "-r" Then
+                Form1.NotifyIcon1.ShowBalloonTip(5000, "更新进度", "重新启动软件", ToolTipIcon.Info)
+                Thread.Sleep(1000)
+                Dim ProcessInfo As System.Diagnostics.ProcessStartInfo = New System.Diagnostics.ProcessStartInfo
+                ' If no candidate was found, FList(0) throws. The error is logged, and nothing is
+                ' restarted.
+                ProcessInfo.FileName = FList(0).FileName
+                Process.Start(ProcessInfo)
+            End If
+
+
+        Catch ex As Exception
+            My.Computer.FileSystem.WriteAllText(rootPath & "\UpdateErr.log", ex.ToString, True)
+        End Try
+        ' Hide the tray icon before exiting so it does not linger in the notification area.
+        Form1.NotifyIcon1.Visible = False
+        Application.Exit()
+    End Sub
+
+
+
+    Sub ChangeShortCut(ByVal tmp As String, ByVal fullname As String, ByVal deep As Integer)
+        Try
+            For Each l1 As String In My.Computer.FileSystem.GetFiles(tmp, FileIO.SearchOption.SearchTopLevelOnly, "*.lnk")
+                Dim Lnk As New ShellLink(l1)
+                If Lnk.ExecuteFile.ToLower.EndsWith("少女计划客户端.exe") OrElse Lnk.ExecuteFile.ToLower.EndsWith("神圣计划客户端.exe") OrElse Lnk.ExecuteFile.ToLower.EndsWith("神圣计划.exe") Then
+                    ' The comparison is case-insensitive, so a link is saved only when its target
+                    ' really differs.
+                    If Lnk.ExecuteFile.ToLower <> fullname.ToLower Then
+                        Lnk.ExecuteFile = fullname
+                        Lnk.Save()
+                    End If
+                    Try
+                        If My.Computer.FileSystem.GetName(l1) <> "神圣计划.lnk" Then My.Computer.FileSystem.RenameFile(l1, "神圣计划.lnk")
+                    Catch ex As Exception
+                        '快捷方式被占用
+                    End Try
+                End If
+
+            Next
+        Catch ex As Exception
+
+        End Try
+
+        If deep > 1 Then
+            Try
+                For Each l2 As String In Directory.GetDirectories(tmp)
+                    ChangeShortCut(l2, fullname, deep)
+                Next
+            Catch ex As Exception
+
+            End Try
+        End If
+    End Sub
+
+    Private Function SortExe(ByVal x As FileVersionInfo, ByVal y As FileVersionInfo) As Int32
+        If x.InternalName = "神圣计划.exe" And y.InternalName <> "神圣计划.exe" Then
+            Return -1
+        End If
+        If x.InternalName <> "神圣计划.exe" And y.InternalName = "神圣计划.exe" Then
+            Return 1
+        End If
+        ' Val reads leading digits only, so a version string with letters stops at the first one.
+        If Val(x.FileVersion.ToString.Replace(".", "")) > Val(y.FileVersion.ToString.Replace(".", "")) Then
+            Return -1
+        End If
+        If Val(x.FileVersion.ToString.Replace(".", "")) = Val(y.FileVersion.ToString.Replace(".", "")) Then
+            Return 0
+        End If
+        Return 1
+    End Function
+
+
+End Module

@@ -56,7 +56,7 @@ Module Module1
                 ' tried.
                 Do
                     Try
-                        My.Computer.FileSystem.MoveFile(tmpfile2, tmpfile2.Replace("\update\", "\"), True)
+                        My.Computer.FileSystem.MoveFile(tmpfile2, tmpfile2.Replace(Path.DirectorySeparatorChar & "update" & Path.DirectorySeparatorChar, Path.DirectorySeparatorChar), True)
                         i = 0
                     Catch ex As Exception
                         Thread.Sleep(500)
@@ -76,7 +76,7 @@ Module Module1
                 i = 0
                 Do
                     Try
-                        My.Computer.FileSystem.MoveDirectory(tmpdir, tmpdir.Replace("\update\", "\"), True)
+                        My.Computer.FileSystem.MoveDirectory(tmpdir, tmpdir.Replace(Path.DirectorySeparatorChar & "update" & Path.DirectorySeparatorChar, Path.DirectorySeparatorChar), True)
                         i = 0
                     Catch ex As Exception
                         Thread.Sleep(500)

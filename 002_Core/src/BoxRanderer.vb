@@ -10,6 +10,18 @@ Imports System.ComponentModel
 Public Class BoxRanderer
     Private owner As Control
 
+    Public Sub New(ByVal o As Control)
+        owner = o
+        ' Without images the glyph is drawn in these colours.
+        NormalForeColor = Color.DimGray
+        HoverForeColor = Color.White
+        HoverBackColor = Color.IndianRed
+        HoverBorderColor = Color.IndianRed
+        PressForeColor = Color.White
+        PressBackColor = Color.DarkRed
+        PressBorderColor = Color.DarkRed
+    End Sub
+
     ''' <summary>
     ''' OutRect is both the hit-test area and the destination, in the owner's parent client
     ''' coordinates; InnerRect is the source area inside the Size bitmap.

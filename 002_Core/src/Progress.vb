@@ -11,6 +11,10 @@ Public Class Progress
     ''' </summary>
     Dim img As Bitmap
 
+    Public Sub New()
+        InitializeComponent()
+    End Sub
+
     Enum ProgressType
         Block = 0
         PIE = 1

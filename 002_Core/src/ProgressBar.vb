@@ -148,4 +148,34 @@ Partial Public Class ProgressBar
         Me.CaleRegion()
     End Sub
 
+    ''' <summary>
+    ''' Builds what OnPaint fills: the rounded border, the inner area inset by BorderWidth, the
+    ''' left Value % of it, and a ShodawHeight band along its top for the shadow.
+    ''' </summary>
+    Private Sub CaleRegion()
+        rect = Me.ClientRectangle
+        Dim inner As Rectangle = rect
+        inner.Inflate(-BorderWidth, -BorderWidth)
+        borderRegon = New Region(RanderHelper.GetRoundedRectPath(rect, Round))
+        InnerRegon = New Region(RanderHelper.GetRoundedRectPath(inner, Round))
+
+        valueRect = New Rectangle(inner.X, inner.Y, inner.Width * Value \ 100, inner.Height)
+        If Value > 0 Then
+            ValueRegon = New Region(valueRect)
+        Else
+            ValueRegon = Nothing
+        End If
+
+        shadowRect = New Rectangle(inner.X, inner.Y, inner.Width, ShodawHeight)
+        If ShodawHeight > 0 AndAlso inner.Width > 0 Then
+            shadowpath = New GraphicsPath()
+            shadowpath.AddRectangle(shadowRect)
+            shadowRegon = InnerRegon.Clone()
+            shadowRegon.Intersect(shadowRect)
+        Else
+            shadowpath = Nothing
+            shadowRegon = Nothing
+        End If
+    End Sub
+
 End Class

@@ -31,6 +31,43 @@ Partial Public Class SelectNumber
     Private rect As Rectangle()
     Private _index As Integer
 
+    ''' <summary>
+    ''' The cell sizes and colours are set before InitializeComponent, whose Size change already
+    ''' lays out the cells.
+    ''' </summary>
+    Public Sub New()
+        CheckValue = New Boolean(9) {}
+        _uncheckbackcolor = New Color() {Color.FromArgb(255, 250, 205), Color.FromArgb(255, 236, 160), Color.FromArgb(253, 220, 120), Color.FromArgb(245, 200, 90), Color.FromArgb(235, 180, 70)}
+        _checkbackColor = New Color() {Color.FromArgb(255, 150, 140), Color.FromArgb(240, 90, 80), Color.FromArgb(220, 40, 40), Color.FromArgb(190, 20, 20), Color.FromArgb(160, 10, 10)}
+        _uncheckforecolor = Color.Black
+        _checkforecolor = Color.White
+        _btnSize = New Size(26, 26)
+        _Radius = 6
+        InitializeComponent()
+    End Sub
+
+    ''' <summary>
+    ''' Lays the 18 cells out in one row: the header, the ten digit balls of ButtonSize, an empty
+    ''' gap, then the six quick-pick buttons, all centred vertically.
+    ''' </summary>
+    Private Sub InitRect()
+        rect = New Rectangle(17) {}
+        Dim top As Integer = (Height - _btnSize.Height) \ 2
+        Dim x As Integer = 2
+        rect(0) = New Rectangle(x, top, 40, _btnSize.Height)
+        x += 44
+        For i As Integer = 1 To 10
+            rect(i) = New Rectangle(x, top, _btnSize.Width, _btnSize.Height)
+            x += _btnSize.Width + 4
+        Next
+        rect(11) = New Rectangle(x, top, 10, _btnSize.Height)
+        x += 14
+        For i As Integer = 12 To 17
+            rect(i) = New Rectangle(x, top, 30, _btnSize.Height)
+            x += 34
+        Next
+    End Sub
+
     Public Property HeadText() As String
         Get
             Return _headtext

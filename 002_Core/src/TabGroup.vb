@@ -373,6 +373,72 @@ Public ReadOnly Property Controls As Control.ControlCollection
     End Sub
 
     ''' <summary>
+    ''' Draws the title bar, the content area and the border, then one HeadWidth-wide header slot
+    ''' for each page with IsVisible, laid out as OnMouseDown and OnMouseClick lay them out.
+    ''' </summary>
+    Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
+        MyBase.OnPaint(e)
+        Dim g As Graphics = e.Graphics
+        g.SmoothingMode = SmoothingMode.HighQuality
+        ' In the other style the title width follows the pages, so it is rebuilt on every paint.
+        titleRect = GetTitleRect()
+        contentRect = New Rectangle(0, TitleHeight, Width - 1, Height - TitleHeight - 1)
+        Using p As New Pen(BorderColor), b As New SolidBrush(InnerColor), cp As GraphicsPath = GetBottomRoundedRectPath(contentRect, Round)
+            g.FillPath(b, cp)
+            g.DrawPath(p, cp)
+            If titleRect.Width > 0 Then
+                Using tp As GraphicsPath = GetTopRoundedRectPath(titleRect, Round)
+                    If TitleBack IsNot Nothing Then
+                        g.SetClip(tp)
+                        g.DrawImage(TitleBack, titleRect, New Rectangle(Point.Empty, TitleBack.Size), GraphicsUnit.Pixel)
+                        g.ResetClip()
+                    Else
+                        Using lb As New LinearGradientBrush(titleRect, TitleColorForm, TitleColorTo, LinearGradientMode.Vertical)
+                            g.FillPath(lb, tp)
+                        End Using
+                    End If
+                    g.DrawPath(p, tp)
+                End Using
+            End If
+        End Using
+
+        Dim r As New Rectangle(0, 0, HeadWidth, TitleHeight)
+        Dim gp As GroupPage
+        For i As Integer = 0 To Controls.Count - 1
+            gp = Controls.Item(i)
+            If gp.IsVisible Then
+                ' The selected slot is marked and the one under the pointer lit.
+                Dim alpha As Integer = 0
+                If i = SelectedIndex Then
+                    alpha = 160
+                ElseIf MSPos IsNot Nothing AndAlso r.Contains(MSPos.Location) Then
+                    alpha = 80
+                End If
+                If alpha > 0 Then
+                    Using b As New SolidBrush(Color.FromArgb(alpha, Color.White))
+                        g.FillRectangle(b, r)
+                    End Using
+                End If
+                Using sf As New StringFormat, b As New SolidBrush(ForeColor)
+                    sf.Alignment = HeadTextAlign
+                    sf.LineAlignment = StringAlignment.Center
+                    g.DrawString(gp.Text, TitleFont, b, New Rectangle(r.X, r.Y + HeadTextVeticalOffset, r.Width, r.Height), sf)
+                End Using
+                If TitleHaveCloseBtn Then
+                    gp.Box.NormalImg = TitleCloseBtnNormal
+                    gp.Box.HoverImg = TitleCloseBtnMove
+                    gp.Box.PressImg = TitleCloseBtnDown
+                    gp.Box.Size = TitleCloseBtnRect.Size
+                    gp.Box.InnerRect = New Rectangle(Point.Empty, TitleCloseBtnRect.Size)
+                    gp.Box.OutRect = New Rectangle(r.X + TitleCloseBtnRect.X, r.Y + TitleCloseBtnRect.Y, TitleCloseBtnRect.Width, TitleCloseBtnRect.Height)
+                    gp.Box.Draw(g)
+                End If
+                r.X += HeadWidth
+            End If
+        Next
+    End Sub
+
+    ''' <summary>
     ''' The radius is used as the arc diameter, so Round 10 gives corners of radius 5. Only the top
     ''' corners are rounded. A radius of 0 or less gives a plain rectangle.
     ''' </summary>

@@ -1,0 +1,67 @@
+Imports System.Reflection
+
+' WinForms under Mono keeps one set of windows: the tests run one at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' What the tests share: a window to host a control, a mouse click, a rendered picture and the
+''' closing of message boxes.
+''' </summary>
+Module Helpers
+    ''' <summary>
+    ''' Shows the control in a form of its own, so it gets a handle, its Load and a first paint.
+    ''' </summary>
+    Function Host(ByVal c As Control) As Form
+        Dim f As New Form With {.ClientSize = New Size(Math.Max(c.Width, 100), Math.Max(c.Height, 100))}
+        f.Controls.Add(c)
+        f.Show()
+        c.Refresh()
+        Application.DoEvents()
+        Return f
+    End Function
+
+    ''' <summary>
+    ''' A left click at (x, y) as the control receives it: down, click, up.
+    ''' </summary>
+    Sub Click(ByVal c As Control, ByVal x As Integer, ByVal y As Integer)
+        Dim e As New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)
+        For Each name As String In {"OnMouseDown", "OnMouseClick", "OnMouseUp"}
+            GetType(Control).GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(c, New Object() {e})
+        Next
+    End Sub
+
+    Function Render(ByVal c As Control) As Bitmap
+        Dim bmp As New Bitmap(c.Width, c.Height)
+        c.DrawToBitmap(bmp, New Rectangle(Point.Empty, c.Size))
+        Return bmp
+    End Function
+
+    Function FindAll(Of T As Control)(ByVal parent As Control) As List(Of T)
+        Dim found As New List(Of T)
+        For Each c As Control In parent.Controls
+            If TypeOf c Is T Then found.Add(CType(c, T))
+            found.AddRange(FindAll(Of T)(c))
+        Next
+        Return found
+    End Function
+
+    ''' <summary>
+    ''' Runs the action and closes each message box it opens, returning their captions.
+    ''' </summary>
+    Function CloseMessageBoxes(ByVal action As Action) As List(Of String)
+        Dim captions As New List(Of String)
+        Using t As New Timer With {.Interval = 100}
+            AddHandler t.Tick, Sub()
+                                   For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                       If f.Modal Then
+                                           captions.Add(f.Text)
+                                           f.Close()
+                                       End If
+                                   Next
+                               End Sub
+            t.Start()
+            action()
+        End Using
+        Return captions
+    End Function
+End Module

@@ -1,0 +1,74 @@
+Imports Core.QFListView
+
+Public Class QFListTests
+    Private Shared Function List(ByVal checkBoxes As Boolean) As QFList
+        Dim l As New QFList With {.Size = New Size(300, 150), .CheckBoxes = checkBoxes}
+        l.Columns.Add(New QFListColumn With {.Text = "名称"})
+        l.Columns.Add(New QFListColumn With {.Text = "数量"})
+        l.Columns.Add(New QFListColumn With {.Text = "操作", .ColumnTP = QFListColumn.ColumnType.Link})
+        For i As Integer = 0 To 3
+            Dim it As New QFListItem("项目" & i)
+            it.SubItems.Add(CStr(i))
+            it.SubItems.Add("查看")
+            l.Items.Add(it)
+        Next
+        Return l
+    End Function
+
+    Private Shared Function Centre(ByVal r As Rectangle) As Point
+        Return New Point(r.X + r.Width \ 2, r.Y + r.Height \ 2)
+    End Function
+
+    <Fact>
+    Public Sub AddedItemTakesTheListColours()
+        Dim l As New QFList With {.ForeColor = Color.Red, .BackColor = Color.Yellow}
+        Dim it As New QFListItem("x")
+        l.Items.Add(it)
+        Assert.Equal(Color.Red, it.ForeColor)
+        Assert.Equal(Color.Yellow, it.BackColor)
+    End Sub
+
+    <Fact>
+    Public Sub CheckBoxClickTogglesAndRaisesItemChecked()
+        Dim l As QFList = List(True)
+        Dim raised As New List(Of QFListItemCheckedEventArgs)
+        AddHandler l.ItemChecked, Sub(s, e) raised.Add(e)
+        Click(l, 10, l.HeaderHeight + l.RowHeight + l.RowHeight \ 2)
+        Assert.True(l.Items.Item(1).Checked)
+        Assert.Same(l.Items.Item(1), raised.Single().Item)
+        Assert.Equal(1, raised(0).index)
+        Assert.False(l.Items.Item(1).Selected)
+    End Sub
+
+    <Fact>
+    Public Sub LinkCellClickRaisesLinkClicked()
+        Dim l As QFList = List(False)
+        Dim raised As New List(Of QFListLinkClickedEventArgs)
+        AddHandler l.LinkClicked, Sub(s, e) raised.Add(e)
+        Dim p As Point = Centre(l.Items.Item(2).SubItems(2).Bound)
+        Click(l, p.X, p.Y)
+        Assert.Equal(2, raised.Single().ColIndex)
+        Assert.Equal(2, raised(0).RowIndex)
+        Assert.Same(l.Items.Item(2).SubItems(2), raised(0).Item)
+        Assert.True(l.Items.Item(2).Selected)
+
+        p = Centre(l.Items.Item(3).SubItems(1).Bound)
+        Click(l, p.X, p.Y)
+        Assert.Single(raised)
+        Assert.True(l.Items.Item(3).Selected)
+        Assert.False(l.Items.Item(2).Selected)
+    End Sub
+
+    <Fact>
+    Public Sub HiddenColumnGivesItsWidthToTheOthers()
+        Dim l As QFList = List(False)
+        Using Host(l)
+            Assert.Equal(100, l.Items.Item(0).SubItems(1).Bound.Width)
+            l.Columns(0).IsVisible = False
+            l.Refresh()
+            Assert.True(l.Items.Item(0).SubItems(0).Bound.IsEmpty)
+            Assert.Equal(150, l.Items.Item(0).SubItems(1).Bound.Width)
+            Assert.Equal(0, l.Items.Item(0).SubItems(1).Bound.X)
+        End Using
+    End Sub
+End Class

@@ -1,0 +1,53 @@
+Imports Core
+
+Public Class TabGroupTests
+    Private Shared Function Group(ByVal ParamArray texts() As String) As TabGroup
+        Dim tg As New TabGroup
+        For Each t As String In texts
+            tg.Pages.Add(New GroupPage With {.Text = t})
+        Next
+        Return tg
+    End Function
+
+    <Fact>
+    Public Sub HeaderClickSelectsAroundAHiddenPage()
+        Dim tg As TabGroup = Group("A", "B", "C")
+        tg.Pages(1).IsVisible = False
+        Dim raised As GroupPageSelectedIndexChangeEventArgs = Nothing
+        AddHandler tg.SelectedIndexChanged, Sub(s, e) raised = e
+        Click(tg, 150, 10)
+        Assert.Equal(2, tg.SelectedIndex)
+        Assert.Equal(2, raised.Index)
+        Assert.Same(tg.Pages(2), raised.GP)
+        Assert.Equal({False, False, True}, tg.GetTabPages().Select(Function(p) p.Visible))
+    End Sub
+
+    <Fact>
+    Public Sub CloseBoxRaisesButtonClickOnly()
+        Dim tg As TabGroup = Group("A", "B")
+        tg.TitleHaveCloseBtn = True
+        tg.TitleCloseBtnRect = New Rectangle(78, 7, 16, 16)
+        Dim buttons As New List(Of Integer), items As New List(Of Integer)
+        AddHandler tg.ButtonClick, Sub(s, i) buttons.Add(i)
+        AddHandler tg.ItemClick, Sub(s, i) items.Add(i)
+        Using Host(tg)
+            Click(tg, 100 + 85, 15)
+            Assert.Equal({1}, buttons)
+            Assert.Empty(items)
+            Click(tg, 100 + 20, 15)
+            Assert.Equal({1}, items)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RemoveAtSelectsThePageBefore()
+        Dim tg As TabGroup = Group("A", "B", "C", "D")
+        tg.SelectedIndex = 3
+        tg.Pages.RemoveAt(2)
+        Assert.Equal(1, tg.SelectedIndex)
+        Assert.Equal("B", tg.SelectGroup.Text)
+        tg.Pages.RemoveAt(0)
+        Assert.Equal(0, tg.SelectedIndex)
+        Assert.Equal("B", tg.SelectGroup.Text)
+    End Sub
+End Class

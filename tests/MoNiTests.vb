@@ -40,6 +40,13 @@ Public Class MoNiTests
             Assert.Equal(3, rows(0).bei)
             Assert.Equal(24, rows(0).points)
             Assert.Equal("", pickers(0).GetCheckNumberStr())
+
+            ' Selecting a row shows its multiplier again.
+            m.BEI = 1
+            Dim grid As DataGridView = FindAll(Of DataGridView)(m).Single()
+            grid.ClearSelection()
+            grid.Rows(0).Selected = True
+            Assert.Equal(3, m.BEI)
         End Using
     End Sub
 

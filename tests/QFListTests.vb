@@ -60,6 +60,23 @@ Public Class QFListTests
     End Sub
 
     <Fact>
+    Public Sub HandledItemPaintDrawsItsOwnCell()
+        Dim l As QFList = List(False)
+        AddHandler l.ItemPaint, Sub(s, e)
+                                    If e.ColIndex = 1 AndAlso e.RowIndex = 2 Then
+                                        e.Graphics.FillRectangle(Brushes.Lime, e.Item.Bound)
+                                        e.Handle = True
+                                    End If
+                                End Sub
+        Using bmp As Bitmap = Render(l)
+            Dim p As Point = Centre(l.Items.Item(2).SubItems(1).Bound)
+            Assert.Equal(Color.Lime.ToArgb(), bmp.GetPixel(p.X, p.Y).ToArgb())
+            p = Centre(l.Items.Item(1).SubItems(1).Bound)
+            Assert.NotEqual(Color.Lime.ToArgb(), bmp.GetPixel(p.X, p.Y).ToArgb())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub HiddenColumnGivesItsWidthToTheOthers()
         Dim l As QFList = List(False)
         Using Host(l)

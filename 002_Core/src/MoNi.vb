@@ -761,7 +761,7 @@ Public Class MoNi
         Return ns.ToArray
     End Function
 
-    Private Sub lv_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub lv_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dgv.SelectionChanged
         Try
             If dgv.SelectedRows.Count > 0 Then
                 Dim row As DataGridViewRow = dgv.SelectedRows(0)

@@ -176,13 +176,21 @@ Public Class QFList
         Return -1
     End Function
 
+    Protected Overrides Sub OnMouseMove(ByVal e As System.Windows.Forms.MouseEventArgs)
+        MyBase.OnMouseMove(e)
+        SetHover(Items.Item(GetItemIndex(e.Location)))
+    End Sub
+
+    Protected Overrides Sub OnMouseLeave(ByVal e As System.EventArgs)
+        MyBase.OnMouseLeave(e)
+        SetHover(Nothing)
+    End Sub
+
     ''' <summary>
     ''' The row under the pointer gets Hover and shows its TooltipText; a selected row keeps
     ''' Selected, and the others go back to Normal.
     ''' </summary>
-    Protected Overrides Sub OnMouseMove(ByVal e As System.Windows.Forms.MouseEventArgs)
-        MyBase.OnMouseMove(e)
-        Dim over As QFListItem = Items.Item(GetItemIndex(e.Location))
+    Private Sub SetHover(ByVal over As QFListItem)
         For Each it As QFListItem In Items
             If it.Selected Then
                 it.Statu = ItemStatu.Selected
@@ -197,11 +205,6 @@ Public Class QFList
             tip.SetToolTip(Me, If(over Is Nothing, String.Empty, over.TooltipText))
             Invalidate()
         End If
-    End Sub
-
-    Protected Overrides Sub OnMouseLeave(ByVal e As System.EventArgs)
-        MyBase.OnMouseLeave(e)
-        OnMouseMove(New MouseEventArgs(MouseButtons.None, 0, -1, -1, 0))
     End Sub
 
     ''' <summary>

@@ -60,6 +60,8 @@ Public Class AutoUpdateTests
 
         RunAutoUpdate("-r qzxwvictim")
 
+        Dim errLog As String = Path.Combine(app, "UpdateErr.log")
+        Assert.False(File.Exists(errLog), If(File.Exists(errLog), File.ReadAllText(errLog), ""))
         Assert.True(victim.WaitForExit(5000))
         Assert.Equal("data", File.ReadAllText(Path.Combine(app, "data.txt")))
         Assert.True(File.Exists(Path.Combine(app, "sub", "file.txt")))
@@ -70,10 +72,10 @@ Public Class AutoUpdateTests
 
         Dim log As String = Path.Combine(app, "started.log")
         Dim until As Date = Now.AddSeconds(20)
-        While Not File.Exists(log) AndAlso Now < until
+        While Not (File.Exists(log) AndAlso File.ReadAllText(log).EndsWith(vbLf)) AndAlso Now < until
             Threading.Thread.Sleep(200)
         End While
-        Dim started() As String = File.ReadAllText(log).Split(" "c)
+        Dim started() As String = File.ReadAllText(log).TrimEnd().Split(" "c)
         Process.GetProcessById(CInt(started(1))).Kill()
         Assert.Equal("神圣计划客户端.exe", started(0))
     End Sub

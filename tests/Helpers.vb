@@ -1,7 +1,7 @@
 Imports System.Reflection
 
-' WinForms under Mono keeps one set of windows: the tests run one at a time.
-<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+' WinForms under Mono keeps one set of windows: the tests run one at a time, on one thread.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True, MaxParallelThreads:=1)>
 
 ''' <summary>
 ''' What the tests share: a window to host a control, a mouse click, a rendered picture and the

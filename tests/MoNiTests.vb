@@ -69,6 +69,26 @@ Public Class MoNiTests
     End Sub
 
     <Fact>
+    Public Sub GroupPlaysCountTheirBets()
+        Dim m As New MoNi
+        Using Host(m)
+            Click(m.tbType, 5 * 88 + 10, 10)
+            For Each d As Integer In {1, 2, 3, 4}
+                ClickDigit(FindAll(Of SelectNumber)(m).Single(), d)
+            Next
+            Button(m, "添加").PerformClick()
+            Click(m.tbType, 6 * 88 + 10, 10)
+            ClickQuick(FindAll(Of SelectNumber)(m).Single(), 0)
+            Button(m, "添加").PerformClick()
+
+            Dim rows() As MoNi.CurrBettingInfo = m.GetContent()
+            Assert.Equal({"CQ前三组三", "CQ前三组六"}, rows.Select(Function(r) r.btp.ToString()))
+            Assert.Equal({"1234", "0123456789"}, rows.Select(Function(r) r.Content))
+            Assert.Equal({12, 120}, rows.Select(Function(r) r.num))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub HeaderClickSelectsTheVisableTabUnderIt()
         Dim tc As New MyTabcontrol With {.HeaderWidth = 50, .Size = New Size(200, 30)}
         tc.Tabs.Add(New MyTabcontrol.TabHeader("A"))

@@ -77,6 +77,26 @@ Public Class QFListTests
     End Sub
 
     <Fact>
+    Public Sub SubItemAddedBeforeItsItemIsDrawnInTheListForeColor()
+        Dim l As New QFList With {.Size = New Size(200, 60), .ForeColor = Color.Red, .Font = New Font(FontFamily.GenericSansSerif, 14, FontStyle.Bold)}
+        l.Columns.Add(New QFListColumn With {.Text = "名称"})
+        l.Columns.Add(New QFListColumn With {.Text = "数量"})
+        Dim it As New QFListItem("x")
+        it.SubItems.Add("888")
+        l.Items.Add(it)
+        Using bmp As Bitmap = Render(l)
+            Dim r As Rectangle = it.SubItems(1).Bound
+            Dim red As Integer = 0
+            For x As Integer = r.Left To r.Right - 1
+                For y As Integer = r.Top To r.Bottom - 1
+                    If bmp.GetPixel(x, y).ToArgb() = Color.Red.ToArgb() Then red += 1
+                Next
+            Next
+            Assert.True(red > 0)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub HiddenColumnGivesItsWidthToTheOthers()
         Dim l As QFList = List(False)
         Using Host(l)

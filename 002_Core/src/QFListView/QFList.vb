@@ -152,7 +152,7 @@ Public Class QFList
             bound = New Rectangle(bound.X + img.Width + 4, bound.Y, bound.Width - img.Width - 4, bound.Height)
         End If
         Dim ft As Font = If(si.Font, Font)
-        Dim fc As Color = si.ForeColor
+        Dim fc As Color = If(si.ForeColor.IsEmpty, ForeColor, si.ForeColor)
         If c.ColumnTP = QFListColumn.ColumnType.Link Then
             ft = New Font(ft, FontStyle.Underline)
             fc = Color.Blue

@@ -1,3 +1,6 @@
+Imports System.ComponentModel
+Imports System.Drawing.Design
+Imports System.Windows.Forms.Design
 Imports Core
 
 Public Class TabGroupTests
@@ -50,4 +53,49 @@ Public Class TabGroupTests
         Assert.Equal(0, tg.SelectedIndex)
         Assert.Equal("B", tg.SelectGroup.Text)
     End Sub
+
+    <Fact>
+    Public Sub PagesEditorAddsAGroupPage()
+        Dim tg As TabGroup = Group("A")
+        Dim pages As PropertyDescriptor = TypeDescriptor.GetProperties(tg)("Pages")
+        Dim editor As UITypeEditor = CType(pages.GetEditor(GetType(UITypeEditor)), UITypeEditor)
+        Dim service As New EditorService With {.Instance = tg, .PropertyDescriptor = pages}
+        editor.EditValue(service, service, tg.Pages)
+        Assert.Equal(2, tg.Pages.Count)
+        Assert.IsType(Of GroupPage)(tg.Pages(1))
+    End Sub
+
+    ''' <summary>
+    ''' What a property grid hands an editor: the property edited and a dialog service whose
+    ''' ShowDialog presses the editor form's Add button, then its OK button.
+    ''' </summary>
+    Private Class EditorService
+        Implements IServiceProvider, ITypeDescriptorContext, IWindowsFormsEditorService
+        Public Property Instance As Object Implements ITypeDescriptorContext.Instance
+        Public Property PropertyDescriptor As PropertyDescriptor Implements ITypeDescriptorContext.PropertyDescriptor
+
+        Public Function ShowDialog(ByVal dialog As Form) As DialogResult Implements IWindowsFormsEditorService.ShowDialog
+            AddHandler dialog.Shown, Sub()
+                                         Dim buttons As List(Of Button) = FindAll(Of Button)(dialog)
+                                         buttons.First(Function(b) b.Text = "Add").PerformClick()
+                                         buttons.First(Function(b) b.Text = "OK").PerformClick()
+                                     End Sub
+            Return dialog.ShowDialog()
+        End Function
+
+        Public Function GetService(ByVal serviceType As Type) As Object Implements IServiceProvider.GetService
+            Return If(serviceType Is GetType(IWindowsFormsEditorService), Me, Nothing)
+        End Function
+
+        Public ReadOnly Property Container As IContainer Implements ITypeDescriptorContext.Container
+        Public Function OnComponentChanging() As Boolean Implements ITypeDescriptorContext.OnComponentChanging
+            Return True
+        End Function
+        Public Sub OnComponentChanged() Implements ITypeDescriptorContext.OnComponentChanged
+        End Sub
+        Public Sub CloseDropDown() Implements IWindowsFormsEditorService.CloseDropDown
+        End Sub
+        Public Sub DropDownControl(ByVal control As Control) Implements IWindowsFormsEditorService.DropDownControl
+        End Sub
+    End Class
 End Class

@@ -5,7 +5,7 @@ Imports System.ComponentModel.Design
 ''' </summary>
 Public Class GroupPageCollectionEditor
     Inherits CollectionEditor
-    Dim types() As Type = {GetType(GroupPage)}
+    Shared types() As Type = {GetType(GroupPage)}
 
     Public Sub New(ByVal type As Type)
         MyBase.New(type)

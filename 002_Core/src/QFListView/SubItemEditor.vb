@@ -5,7 +5,7 @@ Public Class SubItemEditor
     Sub New(type As Type)
         MyBase.New(type)
     End Sub
-    Dim types() As Type = {GetType(SubItem)}
+    Shared types() As Type = {GetType(SubItem)}
     ''' <summary>
     ''' Restricts the designer's add button to plain SubItem, so derived types such as QFListItem
     ''' cannot be created here.

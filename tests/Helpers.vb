@@ -1,4 +1,6 @@
+Imports System.ComponentModel
 Imports System.Reflection
+Imports System.Windows.Forms.Design
 
 ' WinForms under Mono keeps one set of windows: the tests run one at a time, on one thread.
 <Assembly: CollectionBehavior(DisableTestParallelization:=True, MaxParallelThreads:=1)>
@@ -65,3 +67,37 @@ Module Helpers
         Return captions
     End Function
 End Module
+
+''' <summary>
+''' What a property grid hands an editor: the property edited and a dialog service whose
+''' ShowDialog presses the editor form's Add button, then its OK button.
+''' </summary>
+Friend Class EditorService
+    Implements IServiceProvider, ITypeDescriptorContext, IWindowsFormsEditorService
+    Public Property Instance As Object Implements ITypeDescriptorContext.Instance
+    Public Property PropertyDescriptor As PropertyDescriptor Implements ITypeDescriptorContext.PropertyDescriptor
+
+    Public Function ShowDialog(ByVal dialog As Form) As DialogResult Implements IWindowsFormsEditorService.ShowDialog
+        AddHandler dialog.Shown, Sub()
+                                     Dim buttons As List(Of Button) = FindAll(Of Button)(dialog)
+                                     buttons.First(Function(b) b.Text = "Add").PerformClick()
+                                     buttons.First(Function(b) b.Text = "OK").PerformClick()
+                                 End Sub
+        Return dialog.ShowDialog()
+    End Function
+
+    Public Function GetService(ByVal serviceType As Type) As Object Implements IServiceProvider.GetService
+        Return If(serviceType Is GetType(IWindowsFormsEditorService), Me, Nothing)
+    End Function
+
+    Public ReadOnly Property Container As IContainer Implements ITypeDescriptorContext.Container
+    Public Function OnComponentChanging() As Boolean Implements ITypeDescriptorContext.OnComponentChanging
+        Return True
+    End Function
+    Public Sub OnComponentChanged() Implements ITypeDescriptorContext.OnComponentChanged
+    End Sub
+    Public Sub CloseDropDown() Implements IWindowsFormsEditorService.CloseDropDown
+    End Sub
+    Public Sub DropDownControl(ByVal control As Control) Implements IWindowsFormsEditorService.DropDownControl
+    End Sub
+End Class

@@ -1,3 +1,5 @@
+Imports System.ComponentModel
+Imports System.Drawing.Design
 Imports Core.QFListView
 
 Public Class QFListTests
@@ -107,5 +109,19 @@ Public Class QFListTests
             Assert.Equal(150, l.Items.Item(0).SubItems(1).Bound.Width)
             Assert.Equal(0, l.Items.Item(0).SubItems(1).Bound.X)
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub SubItemsEditorAddsASubItem()
+        Dim it As New QFListItem("行")
+        it.SubItems.Add("7")
+        Dim subItems As PropertyDescriptor = TypeDescriptor.GetProperties(it)("SubItems")
+        Dim editor As UITypeEditor = CType(subItems.GetEditor(GetType(UITypeEditor)), UITypeEditor)
+        Dim service As New EditorService With {.Instance = it, .PropertyDescriptor = subItems}
+        editor.EditValue(service, service, it.SubItems)
+        Assert.Equal(3, it.SubItems.Count)
+        Assert.Same(it, it.SubItems(0))
+        Assert.Equal("7", it.SubItems(1).Text)
+        Assert.Equal(GetType(SubItem), it.SubItems(2).GetType())
     End Sub
 End Class

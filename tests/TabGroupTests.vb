@@ -1,6 +1,5 @@
 Imports System.ComponentModel
 Imports System.Drawing.Design
-Imports System.Windows.Forms.Design
 Imports Core
 
 Public Class TabGroupTests
@@ -65,37 +64,20 @@ Public Class TabGroupTests
         Assert.IsType(Of GroupPage)(tg.Pages(1))
     End Sub
 
-    ''' <summary>
-    ''' What a property grid hands an editor: the property edited and a dialog service whose
-    ''' ShowDialog presses the editor form's Add button, then its OK button.
-    ''' </summary>
-    Private Class EditorService
-        Implements IServiceProvider, ITypeDescriptorContext, IWindowsFormsEditorService
-        Public Property Instance As Object Implements ITypeDescriptorContext.Instance
-        Public Property PropertyDescriptor As PropertyDescriptor Implements ITypeDescriptorContext.PropertyDescriptor
-
-        Public Function ShowDialog(ByVal dialog As Form) As DialogResult Implements IWindowsFormsEditorService.ShowDialog
-            AddHandler dialog.Shown, Sub()
-                                         Dim buttons As List(Of Button) = FindAll(Of Button)(dialog)
-                                         buttons.First(Function(b) b.Text = "Add").PerformClick()
-                                         buttons.First(Function(b) b.Text = "OK").PerformClick()
-                                     End Sub
-            Return dialog.ShowDialog()
-        End Function
-
-        Public Function GetService(ByVal serviceType As Type) As Object Implements IServiceProvider.GetService
-            Return If(serviceType Is GetType(IWindowsFormsEditorService), Me, Nothing)
-        End Function
-
-        Public ReadOnly Property Container As IContainer Implements ITypeDescriptorContext.Container
-        Public Function OnComponentChanging() As Boolean Implements ITypeDescriptorContext.OnComponentChanging
-            Return True
-        End Function
-        Public Sub OnComponentChanged() Implements ITypeDescriptorContext.OnComponentChanged
-        End Sub
-        Public Sub CloseDropDown() Implements IWindowsFormsEditorService.CloseDropDown
-        End Sub
-        Public Sub DropDownControl(ByVal control As Control) Implements IWindowsFormsEditorService.DropDownControl
-        End Sub
-    End Class
+    <Fact>
+    Public Sub SettingAPageReplacesItInPlace()
+        Dim tg As TabGroup = Group("A", "B", "C")
+        tg.SelectedIndex = 1
+        Dim b As GroupPage = tg.Pages(1)
+        Dim changed As GroupPage = Nothing
+        AddHandler tg.ControlChanged, Sub(g) changed = g
+        Dim page As New GroupPage With {.Text = "新"}
+        tg.Pages(1) = page
+        Assert.Equal({"A", "新", "C"}, tg.GetTabPages().Select(Function(p) p.Text))
+        Assert.Same(page, tg.Pages(1))
+        Assert.Null(b.Parent)
+        Assert.Equal({False, True, False}, tg.GetTabPages().Select(Function(p) p.Visible))
+        Assert.Same(page, tg.SelectGroup)
+        Assert.Same(page, changed)
+    End Sub
 End Class

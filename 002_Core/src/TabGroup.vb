@@ -571,7 +571,12 @@ Public ReadOnly Property Controls As Control.ControlCollection
     ''' </summary>
     Public Sub SetTabPage(ByVal index As Integer, ByVal value As GroupPage)
         Dim g As GroupPage = Controls.Item(index)
-        g = value
+        Controls.Remove(g)
+        Controls.Add(value)
+        Controls.SetChildIndex(value, index)
+        value.Dock = DockStyle.Fill
+        If index = SelectedIndex Then SetSelect(index) Else value.Visible = False
+        startControlChanged(value)
     End Sub
 
     Private Function GetTitleRect() As Rectangle

@@ -52,8 +52,7 @@ Public Class SubItemCollect
     End Sub
 
     Public Sub CopyTo(array As System.Array, index As Integer) Implements System.Collections.ICollection.CopyTo
-        ' The target must be a SubItem array. Any other array type fails the cast.
-        owner._SubItem.CopyTo(DirectCast(array, SubItem()), index)
+        DirectCast(owner._SubItem, System.Collections.ICollection).CopyTo(array, index)
     End Sub
 
     Public ReadOnly Property Count As Integer Implements System.Collections.ICollection.Count

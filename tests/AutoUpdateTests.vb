@@ -88,11 +88,11 @@ Public Class AutoUpdateTests
     End Sub
 
     <Fact>
-    Public Sub NamedClientSortsFirstThenVersionDigits()
+    Public Sub NamedClientSortsFirstThenNewestVersion()
         PutClient("少女计划客户端", "1.3.0")
         PutClient("神圣计划客户端", "1.2.10")
         RunAutoUpdate("")
-        Assert.Equal({"神圣计划客户端.exe"}, Exes())
+        Assert.Equal({"少女计划客户端.exe"}, Exes())
 
         PutClient("神圣计划", "1.0")
         RunAutoUpdate("")

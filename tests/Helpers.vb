@@ -38,6 +38,16 @@ Module Helpers
         Return bmp
     End Function
 
+    Function CountPixels(ByVal bmp As Bitmap, ByVal match As Func(Of Color, Boolean)) As Integer
+        Dim n As Integer = 0
+        For x As Integer = 0 To bmp.Width - 1
+            For y As Integer = 0 To bmp.Height - 1
+                If match(bmp.GetPixel(x, y)) Then n += 1
+            Next
+        Next
+        Return n
+    End Function
+
     Function FindAll(Of T As Control)(ByVal parent As Control) As List(Of T)
         Dim found As New List(Of T)
         For Each c As Control In parent.Controls

@@ -61,10 +61,18 @@ Public Class MoNiTests
             Assert.Equal({"提示"}, CloseMessageBoxes(Sub() Button(m, "添加").PerformClick()))
             Assert.Empty(m.GetContent())
 
+            ' A separator typed after an entry stays, with the caret after it.
+            box.Text = "123,"
+            Assert.Equal("123 ", box.Text)
+            Assert.Equal(4, box.SelectionStart)
             box.Text = "123,456"
             Button(m, "添加").PerformClick()
             Assert.Equal("123 456", m.GetContent().Single().Content)
             Assert.Equal(2, m.GetContent()(0).num)
+
+            ' AddContent checks the length rule of the play it names, not of the selected one.
+            Assert.Empty(CloseMessageBoxes(Sub() m.AddContent("后二单式", "12 34")))
+            Assert.Equal("12 34", m.GetContent()(1).Content)
         End Using
     End Sub
 

@@ -54,6 +54,16 @@ Public Class TabGroupTests
     End Sub
 
     <Fact>
+    Public Sub InsertedPageFillsTheGroupAndStaysHidden()
+        Dim tg As TabGroup = Group("A", "B")
+        Dim page As New GroupPage With {.Text = "新"}
+        tg.Pages.Insert(1, page)
+        Assert.Equal({"A", "新", "B"}, tg.GetTabPages().Select(Function(p) p.Text))
+        Assert.Equal(DockStyle.Fill, page.Dock)
+        Assert.Equal({True, False, False}, tg.GetTabPages().Select(Function(p) p.Visible))
+    End Sub
+
+    <Fact>
     Public Sub PagesEditorAddsAGroupPage()
         Dim tg As TabGroup = Group("A")
         Dim pages As PropertyDescriptor = TypeDescriptor.GetProperties(tg)("Pages")

@@ -105,8 +105,8 @@ Module Module1
 
 
             ' The executable whose InternalName is the first of the three names always sorts
-            ' first. The others sort by version digits with the dots removed. For example, 1.2.10
-            ' gives 1210 and beats 1.3.0, which gives 130.
+            ' first. The others sort by file version, newest first. For example, 1.3.0 beats
+            ' 1.2.10.
             FList.Sort(AddressOf SortExe)
 
             If FList.Count > 0 Then
@@ -223,14 +223,18 @@ Module Module1
         If x.InternalName <> "神圣计划.exe" And y.InternalName = "神圣计划.exe" Then
             Return 1
         End If
-        ' Val reads leading digits only, so a version string with letters stops at the first one.
-        If Val(x.FileVersion.ToString.Replace(".", "")) > Val(y.FileVersion.ToString.Replace(".", "")) Then
+        ' The version parts are compared one by one, major first, so 1.3.0 beats 1.2.10.
+        If FileVersionOf(x) > FileVersionOf(y) Then
             Return -1
         End If
-        If Val(x.FileVersion.ToString.Replace(".", "")) = Val(y.FileVersion.ToString.Replace(".", "")) Then
+        If FileVersionOf(x) = FileVersionOf(y) Then
             Return 0
         End If
         Return 1
+    End Function
+
+    Private Function FileVersionOf(ByVal f As FileVersionInfo) As Version
+        Return New Version(f.FileMajorPart, f.FileMinorPart, f.FileBuildPart, f.FilePrivatePart)
     End Function
 
 

@@ -185,29 +185,29 @@ Public Class BoxRanderer
 
             Case BoxStyle.Left
                 Using b As New SolidBrush(foreColor)
-                    g.FillPolygon(b, New Point() {New Point(Size.Width - 6 + x, 5 + y), _
-                                                  New Point(Size.Width - 6 + x, Size.Height - 6 + y), _
-                                                  New Point(5 + x, Size.Height \ 2 + y)})
+                    g.FillPolygon(b, New Point() {New Point(imageSize.Width - 6 + x, 5 + y), _
+                                                  New Point(imageSize.Width - 6 + x, imageSize.Height - 6 + y), _
+                                                  New Point(5 + x, imageSize.Height \ 2 + y)})
                 End Using
 
             Case BoxStyle.Right
                 Using b As New SolidBrush(foreColor)
                     g.FillPolygon(b, New Point() {New Point(5 + x, 5 + y), _
-                                                  New Point(5 + x, Size.Height - 6 + y), _
-                                                  New Point(Size.Width - 6 + x, Size.Height \ 2 + y)})
+                                                  New Point(5 + x, imageSize.Height - 6 + y), _
+                                                  New Point(imageSize.Width - 6 + x, imageSize.Height \ 2 + y)})
                 End Using
             Case BoxStyle.Up
                 Using b As New SolidBrush(foreColor)
-                    g.FillPolygon(b, New Point() {New Point(4 + x, Size.Height - 7 + y), _
-                                                  New Point(Size.Width - 5 + x, Size.Height - 7 + y), _
-                                                  New Point(Size.Width \ 2 + x, 5 + y)})
+                    g.FillPolygon(b, New Point() {New Point(4 + x, imageSize.Height - 7 + y), _
+                                                  New Point(imageSize.Width - 5 + x, imageSize.Height - 7 + y), _
+                                                  New Point(imageSize.Width \ 2 + x, 5 + y)})
                 End Using
 
             Case BoxStyle.Down
                 Using b As New SolidBrush(foreColor)
                     g.FillPolygon(b, New Point() {New Point(4 + x, 6 + y), _
-                                                  New Point(Size.Width - 5 + x, 6 + y), _
-                                                  New Point(Size.Width \ 2 + x, Size.Height - 7 + y)})
+                                                  New Point(imageSize.Width - 5 + x, 6 + y), _
+                                                  New Point(imageSize.Width \ 2 + x, imageSize.Height - 7 + y)})
                 End Using
         End Select
     End Sub

@@ -125,10 +125,11 @@ Public Class dataPaper
                 Dim v As Integer
                 ' Text that does not parse, such as an empty box, keeps the current page.
                 If Not Integer.TryParse(txtpg.Text, v) Then v = _currpg
-                v = Math.Max(1, Math.Min(totalPg, v))
+                ' With no pages the page stays 0, as cale sets it, and no page is asked for.
+                v = Math.Min(totalPg, Math.Max(1, v))
                 _currpg = v
                 UpdateState()
-                RaiseEvent PageChangeed(Me, _currpg)
+                If v > 0 Then RaiseEvent PageChangeed(Me, _currpg)
                 e.Handled = True
             ElseIf (c = 8) Then
 

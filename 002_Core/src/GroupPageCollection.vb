@@ -144,6 +144,13 @@ Implements System.Collections.IList
         ' Add appends the page at the end, then SetChildIndex moves it. With three pages,
         ' Insert(1, p) puts p at index 1 and moves the old pages 1 and 2 to 2 and 3.
         owner.Controls.SetChildIndex(tabPage, index)
+        ' Like Add, the page fills the control and stays hidden unless it is the only one.
+        tabPage.Dock = DockStyle.Fill
+        tabPage.Visible = False
+        If owner.Controls.Count = 1 Then
+            owner.SelectedIndex = 0
+            tabPage.Visible = True
+        End If
         owner.startControlAdd(tabPage)
     End Sub
 

@@ -1,7 +1,7 @@
 Imports System.ComponentModel, System.Drawing.Text, System.Drawing.Drawing2D, System.Drawing
 Public Class MarkLabel
     Inherits Control
-    Private agn As ContentAlignment
+    Private agn As ContentAlignment = ContentAlignment.MiddleLeft
     ''' <summary>
     ''' Any change to the alignment repaints at once, because the offsets are worked out on every
     ''' paint.
@@ -15,7 +15,7 @@ Public Class MarkLabel
             Invalidate()
         End Set
     End Property
-    Private MS As String
+    Private MS As String = String.Empty
     Private mbc As Color
     Public Property MaskBackColor() As Color
         Get
@@ -29,7 +29,8 @@ Public Class MarkLabel
     Private mf As Font
     Public Property MaskFont() As Font
         Get
-            Return mf
+            ' Until a mask font is set, the marked characters use the label's own Font.
+            Return If(mf, Font)
         End Get
         Set(ByVal value As Font)
             mf = value
@@ -107,12 +108,15 @@ Public Class MarkLabel
         DrawText(e.Graphics)
     End Sub
     Private Sub DrawText(ByVal gr As Graphics)
-        gr.FillRectangle(New SolidBrush(BackColor), ClientRectangle)
+        Using b As New SolidBrush(BackColor)
+            gr.FillRectangle(b, ClientRectangle)
+        End Using
+        ' An empty text measures 0 by 0, and no bitmap can be made that small.
+        If Text.Length = 0 Then Return
         Dim singleLineBitmap As Bitmap = DrawToImage(gr)
         ' Each case places the line bitmap by integer division. With Height 30 and a bitmap 17
         ' high, the vertical offset is (30 - 17) \ 2 = 6. A bitmap larger than the control gets a
-        ' negative offset and is cut at the edges. If the field keeps its default of 0, no case
-        ' matches, so only the background is painted.
+        ' negative offset and is cut at the edges. The alignment starts as MiddleLeft.
         Select Case agn
             Case ContentAlignment.MiddleLeft
                 gr.DrawImage(singleLineBitmap, New Rectangle(0, (Height - singleLineBitmap.Height) \ 2, singleLineBitmap.Width, singleLineBitmap.Height), New Rectangle(Point.Empty, singleLineBitmap.Size), GraphicsUnit.Pixel)
@@ -133,6 +137,7 @@ Public Class MarkLabel
             Case ContentAlignment.TopRight
                 gr.DrawImage(singleLineBitmap, New Rectangle(Width - singleLineBitmap.Width, 0, singleLineBitmap.Width, singleLineBitmap.Height), New Rectangle(Point.Empty, singleLineBitmap.Size), GraphicsUnit.Pixel)
         End Select
+        singleLineBitmap.Dispose()
         singleLineBitmap = Nothing
     End Sub
     ''' <summary>

@@ -13,7 +13,9 @@ Public Class MyMenuRender
         If TypeOf e.ToolStrip Is ToolStripDropDown Then
             '背景颜色渲染
             If StyleConfig.DropDownBackImage Is Nothing Then
-                e.Graphics.FillRectangle(New SolidBrush(StyleConfig.DropDownItemBackColor), e.AffectedBounds)
+                Using b As New SolidBrush(StyleConfig.DropDownItemBackColor)
+                    e.Graphics.FillRectangle(b, e.AffectedBounds)
+                End Using
             Else
                 '背景图片渲染
                 e.Graphics.DrawImage(StyleConfig.DropDownBackImage, e.AffectedBounds, New Rectangle(Point.Empty, StyleConfig.DropDownBackImage.Size), GraphicsUnit.Pixel)
@@ -82,13 +84,17 @@ Public Class MyMenuRender
 
     Protected Overrides Sub OnRenderSeparator(e As ToolStripSeparatorRenderEventArgs)
         '分隔符颜色渲染
-        e.Graphics.DrawLine(New Pen(StyleConfig.SeparatorColor), 0, 2, e.Item.Width, 2)
+        Using p As New Pen(StyleConfig.SeparatorColor)
+            e.Graphics.DrawLine(p, 0, 2, e.Item.Width, 2)
+        End Using
     End Sub
 
     Protected Overrides Sub OnRenderToolStripBorder(e As ToolStripRenderEventArgs)
         If TypeOf e.ToolStrip Is ToolStripDropDown Then
             '下拉菜单边框颜色渲染
-            e.Graphics.DrawRectangle(New Pen(StyleConfig.DropDownBorder), 0, 0, e.AffectedBounds.Width - 1, e.AffectedBounds.Height - 1)
+            Using p As New Pen(StyleConfig.DropDownBorder)
+                e.Graphics.DrawRectangle(p, 0, 0, e.AffectedBounds.Width - 1, e.AffectedBounds.Height - 1)
+            End Using
         Else
             '其他
             MyBase.OnRenderToolStripBorder(e)
@@ -103,16 +109,18 @@ Public Class MyMenuRender
 
     Private Sub FillLineGradient(ByVal g As Graphics, ByVal rect As Rectangle, ByVal startcolor As Color, ByVal endcolor As Color, ByVal angle As Single, blend As Blend)
         '线性背景色渲染
-        Dim mybrush As LinearGradientBrush = New LinearGradientBrush(rect, startcolor, endcolor, angle)
+        Using mybrush As LinearGradientBrush = New LinearGradientBrush(rect, startcolor, endcolor, angle)
 
-        If blend IsNot Nothing Then
-            mybrush.Blend = blend
-        End If
-        Dim path As GraphicsPath = New GraphicsPath()
-        path.AddRectangle(rect)
-        ' The smoothing mode stays set on the shared Graphics for later drawing.
-        g.SmoothingMode = SmoothingMode.AntiAlias
-        g.FillPath(mybrush, path)
+            If blend IsNot Nothing Then
+                mybrush.Blend = blend
+            End If
+            Using path As GraphicsPath = New GraphicsPath()
+                path.AddRectangle(rect)
+                ' The smoothing mode stays set on the shared Graphics for later drawing.
+                g.SmoothingMode = SmoothingMode.AntiAlias
+                g.FillPath(mybrush, path)
+            End Using
+        End Using
     End Sub
 
     Public Sub New()
@@ -159,8 +167,12 @@ Public Class ContextMenuStrip_Ex
     Protected Overrides Sub OnSizeChanged(e As EventArgs)
         MyBase.OnSizeChanged(e)
         ' The Region clips painting and mouse input, and it is rebuilt from the current client
-        ' size on each change.
-        Me.Region = New Region(RanderHelper.CreatePath(Me.ClientRectangle, Radius, RoundStyle, True))
+        ' size on each change. The old Region and the path are let go.
+        Dim old As Region = Me.Region
+        Using path As GraphicsPath = RanderHelper.CreatePath(Me.ClientRectangle, Radius, RoundStyle, True)
+            Me.Region = New Region(path)
+        End Using
+        If old IsNot Nothing Then old.Dispose()
         For Each item As ToolStripItem In Me.Items
             item.Invalidate()
         Next
@@ -168,7 +180,11 @@ Public Class ContextMenuStrip_Ex
 
     Protected Overrides Sub OnLocationChanged(e As EventArgs)
         MyBase.OnLocationChanged(e)
-        Me.Region = New Region(RanderHelper.CreatePath(Me.ClientRectangle, Radius, RoundStyle, True))
+        Dim old As Region = Me.Region
+        Using path As GraphicsPath = RanderHelper.CreatePath(Me.ClientRectangle, Radius, RoundStyle, True)
+            Me.Region = New Region(path)
+        End Using
+        If old IsNot Nothing Then old.Dispose()
         For Each item As ToolStripItem In Me.Items
             ' Only menu items are repainted here, unlike the size handler.
             If TypeOf item Is ToolStripMenuItem Then
@@ -179,7 +195,11 @@ Public Class ContextMenuStrip_Ex
 
     Protected Overrides Sub OnInvalidated(e As InvalidateEventArgs)
         MyBase.OnInvalidated(e)
-        Me.Region = New Region(RanderHelper.CreatePath(Me.ClientRectangle, Radius, RoundStyle, True))
+        Dim old As Region = Me.Region
+        Using path As GraphicsPath = RanderHelper.CreatePath(Me.ClientRectangle, Radius, RoundStyle, True)
+            Me.Region = New Region(path)
+        End Using
+        If old IsNot Nothing Then old.Dispose()
     End Sub
 
     Protected Overrides Sub OnPaint(e As PaintEventArgs)

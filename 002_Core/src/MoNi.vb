@@ -131,6 +131,9 @@ Public Class MoNi
     ''' </summary>
     Private Sub tbContent_SelectedIndexChanged(ByVal sender As System.Object, ByVal index As Integer) Handles tbContent.SelectedIndexChanged
         If tbContent.SelectTabIndex > -1 And tbContent.Tabs.Count > 0 Then
+            For Each old As Control In flp.Controls.Cast(Of Control).ToArray()
+                old.Dispose()
+            Next
             flp.Controls.Clear()
             lbltip2.Text = String.Format("您选择了{0}注,共{1}金币", 0, 0)
             Dim s As String = tbContent.Tabs(tbContent.SelectTabIndex).Text
@@ -381,7 +384,8 @@ Public Class MoNi
 
     ''' <summary>
     ''' Turns commas, line breaks and tabs into single spaces and counts one bet per entry. For
-    ''' example, "123,456\r\n789" becomes "123 456 789", which is 3 bets.
+    ''' example, "123,456\r\n789" becomes "123 456 789", which is 3 bets. A separator typed after
+    ''' the last entry stays as one space, so the next entry can be typed after it.
     ''' </summary>
     Public Sub TextChange(ByVal sender As Object, ByVal e As EventArgs)
         Dim tb As TextBox = CType(sender, TextBox)
@@ -401,12 +405,15 @@ Public Class MoNi
             If tempstr = str Then Exit Do
             str = tempstr
         Loop
-        str = str.Trim()
+        str = str.TrimStart()
 
-        Dim s() As String = Split(str, " ")
+        Dim s() As String = Split(str.Trim, " ")
         ' Writing Text re-enters this handler. The normalised string is stable under these
-        ' replacements, so the second pass yields the same text.
-        tb.Text = str.Trim
+        ' replacements, so the second pass yields the same text. The caret goes back to the end.
+        If tb.Text <> str Then
+            tb.Text = str
+            tb.SelectionStart = str.Length
+        End If
         If s IsNot Nothing AndAlso s.Length > 0 Then
             lbltip2.Text = "您选择了" & s.Length & "注"
             lbltip2.Tag = s.Length
@@ -415,20 +422,21 @@ Public Class MoNi
     End Sub
 
 
-    Public Function CheckYanzheng(ByVal s As String) As Object
-        Return CheckYanzheng(Split(s, " "))
+    Public Function CheckYanzheng(ByVal s As String, Optional ByVal nm As String = Nothing) As Object
+        Return CheckYanzheng(Split(s, " "), nm)
     End Function
 
     ''' <summary>
     ''' Returns a Boolean as Object. A sub-type name containing 三 needs 3-digit entries, one
-    ''' containing 二 needs 2, and any other name defaults to 3. The first failing entry shows a
-    ''' message and stops the check.
+    ''' containing 二 needs 2, and any other name defaults to 3. The name is nm, or the selected
+    ''' sub-type when nm is Nothing. The first failing entry shows a message and stops the check.
     ''' </summary>
-    Public Function CheckYanzheng(ByVal ss() As String) As Object
+    Public Function CheckYanzheng(ByVal ss() As String, Optional ByVal nm As String = Nothing) As Object
         Dim len = 3
-        If tbContent.Tabs(tbContent.SelectTabIndex).Text.IndexOf("三") > -1 Then
+        If nm Is Nothing Then nm = tbContent.Tabs(tbContent.SelectTabIndex).Text
+        If nm.IndexOf("三") > -1 Then
             len = 3
-        ElseIf tbContent.Tabs(tbContent.SelectTabIndex).Text.IndexOf("二") > -1 Then
+        ElseIf nm.IndexOf("二") > -1 Then
             len = 2
         End If
         For Each s As String In ss
@@ -516,13 +524,15 @@ Public Class MoNi
                 ni.Total = content.Length() * content.Length() * content.Length()
                 ni.Bei = Convert.ToInt32(nudBei.Value)
             Case BettingType.CQ后三单式, BettingType.CQ前三单式, BettingType.CQ后二单式, BettingType.CQ前二单式
-                If CheckYanzheng(content) = False Then Exit Sub
+                If CheckYanzheng(content, nm) = False Then Exit Sub
                 ni.Number = content
                 ' One bet per space-separated entry. For example, "123 456" counts 2.
                 ni.Total = Split(content, " ").Length
                 ni.Bei = Convert.ToInt32(nudBei.Value)
 
-
+            Case Else
+                ' The group, four-star and five-star plays are added through the pickers only.
+                Exit Sub
         End Select
         Dim index As Integer = dgv.Rows.Add()
         Dim row As DataGridViewRow = dgv.Rows(index)

@@ -46,6 +46,7 @@ Public Class MyGifBox : Inherits Control
             End If
         End Get
         Set(ByVal value As Image)
+            StopAnimate()
             img = value
             If img IsNot Nothing Then
                 Me.Width = img.Width
@@ -54,6 +55,7 @@ Public Class MyGifBox : Inherits Control
         End Set
     End Property
     Public Sub UpdatePath()
+        StopAnimate()
         img = System.Drawing.Image.FromFile(_path)
         If Not img Is Nothing Then
             Width = img.Width
@@ -67,6 +69,19 @@ Public Class MyGifBox : Inherits Control
             System.Drawing.ImageAnimator.Animate(img, AddressOf Me.OnFrameChanged)
             currentlyAnimating = True
         End If
+    End Sub
+
+    ''' <summary>
+    ''' Lets go of the image that is shown now, so that the next paint animates the new one.
+    ''' </summary>
+    Private Sub StopAnimate()
+        If currentlyAnimating Then System.Drawing.ImageAnimator.StopAnimate(img, AddressOf Me.OnFrameChanged)
+        currentlyAnimating = False
+    End Sub
+
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        StopAnimate()
+        MyBase.Dispose(disposing)
     End Sub
 
     Private Sub OnFrameChanged(ByVal o As Object, ByVal e As EventArgs)

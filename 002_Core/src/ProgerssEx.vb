@@ -127,6 +127,8 @@ Public Class ProgerssEx
     Protected Sub PaintBackground(ByVal c1 As Color, ByVal c2 As Color)
         ' Zero-size bitmaps cannot be created, and the old images are kept.
         If Me.Width = 0 Or Me.Height = 0 Then Return
+        If img1 IsNot Nothing Then img1.Dispose()
+        If img2 IsNot Nothing Then img2.Dispose()
         img1 = New Bitmap(Me.Width * 2, Me.Height)
         img2 = New Bitmap(Me.Width, Me.Height)
 
@@ -140,6 +142,7 @@ Public Class ProgerssEx
         b.SetSigmaBellShape(0.5F)
         G.FillRectangle(b, r)
         b.Dispose()
+        G.Dispose()
     End Sub
 
     Public Sub New()
@@ -157,6 +160,8 @@ Public Class ProgerssEx
 
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
         sleft += stp * tt
+        ' A step that passes the width carries on from the same place in the next copy.
+        If sleft >= Me.Width Then sleft -= Me.Width
         Invalidate()
     End Sub
 

@@ -75,8 +75,8 @@ Public Class Progress
     End Property
     Private _enable As Boolean
     ''' <summary>
-    ''' Creates and hooks the timer on demand if it is missing. Turning it off resets the value to
-    ''' 0.
+    ''' Creates the timer on demand if it is missing; its Handles clause hooks Tick. Turning it off
+    ''' resets the value to 0.
     ''' </summary>
     Public Property Enable() As Boolean
         Get
@@ -88,7 +88,6 @@ Public Class Progress
         Set(ByVal value As Boolean)
             If Timer1 Is Nothing Then
                 Timer1 = New System.Windows.Forms.Timer()
-                AddHandler Timer1.Tick, AddressOf Timer1_Tick
             End If
             Timer1.Enabled = value
             If Not Timer1.Enabled Then
@@ -99,7 +98,10 @@ Public Class Progress
     End Property
     Protected Overrides Sub OnSizeChanged(ByVal e As EventArgs)
         MyBase.OnSizeChanged(e)
-        ' The buffer must match the new size, or the copy in OnPaint would crop or leave gaps.
+        ' The buffer must match the new size, or the copy in OnPaint would crop or leave gaps. A
+        ' control of no area keeps its old buffer, since no bitmap can be made that small.
+        If Me.Width <= 0 OrElse Me.Height <= 0 Then Return
+        If img IsNot Nothing Then img.Dispose()
         img = New Bitmap(Me.Width, Me.Height)
     End Sub
     Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
@@ -135,8 +137,10 @@ Public Class Progress
                     rect.Inflate(-5, -5)
                     ' Sweep is Value*360\100 degrees, clockwise from 3 o'clock. For example, 25
                     ' gives 90.
-                    g.FillPie(New System.Drawing.SolidBrush(Control.DefaultForeColor), Me.DisplayRectangle, 0, Value * 360 \ 100)
-                    g.FillPie(New System.Drawing.SolidBrush(Color.Red), rect, 0, Value * 360 \ 100)
+                    Using outer As New System.Drawing.SolidBrush(Control.DefaultForeColor), inner As New System.Drawing.SolidBrush(Color.Red)
+                        g.FillPie(outer, Me.DisplayRectangle, 0, Value * 360 \ 100)
+                        g.FillPie(inner, rect, 0, Value * 360 \ 100)
+                    End Using
                 End Using
         End Select
         ' Copies only the invalidated area from the buffer.

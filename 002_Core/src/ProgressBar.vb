@@ -89,9 +89,13 @@ Partial Public Class ProgressBar
         e.Graphics.SmoothingMode = SmoothingMode.HighQuality
 
         'paint boder 
-        e.Graphics.FillRegion(New SolidBrush(Me.BorderColor), borderRegon)
+        Using b As New SolidBrush(Me.BorderColor)
+            e.Graphics.FillRegion(b, borderRegon)
+        End Using
         'paint inner 
-        e.Graphics.FillRegion(New SolidBrush(Me.InnerColor), InnerRegon)
+        Using b As New SolidBrush(Me.InnerColor)
+            e.Graphics.FillRegion(b, InnerRegon)
+        End Using
 
         'paint shadow
         If Not Me.shadowRegon Is Nothing Then
@@ -112,7 +116,9 @@ Partial Public Class ProgressBar
             ' Clipping to the inner region keeps the value fill off the border. The clip stays
             ' set, so the text below is clipped too.
             e.Graphics.Clip = InnerRegon
-            e.Graphics.FillRegion(New SolidBrush(Me.ValueColor), Me.ValueRegon)
+            Using b As New SolidBrush(Me.ValueColor)
+                e.Graphics.FillRegion(b, Me.ValueRegon)
+            End Using
 
             ' The two end colours are overridden by the Colors/Postions blend assigned below.
             Using brush As New LinearGradientBrush(New Point(Me.valueRect.X, Me.valueRect.Y - 1), New Point(valueRect.X, valueRect.Bottom), Color.Aqua, Color.Azure)
@@ -133,7 +139,9 @@ Partial Public Class ProgressBar
         Dim sf As SizeF = e.Graphics.MeasureString(showText, Me.Font)
         ' Centres the text in rect. For example, width 200 and text width 37.5 give CLng(162.5) =
         ' 162, and 162\2 = 81 px from rect.X.
-        e.Graphics.DrawString(showText, Me.Font, New SolidBrush(Me.ForeColor), Me.rect.X + CLng(rect.Width - sf.Width) \ 2, Me.rect.Y + CLng(rect.Height - sf.Height) \ 2)
+        Using b As New SolidBrush(Me.ForeColor)
+            e.Graphics.DrawString(showText, Me.Font, b, Me.rect.X + CLng(rect.Width - sf.Width) \ 2, Me.rect.Y + CLng(rect.Height - sf.Height) \ 2)
+        End Using
 
     End Sub
 

@@ -55,7 +55,9 @@ Public Class RedRanderer
                 Dim loc As Point = Me.GetLocation(rect)
                 loc.Offset(Me.Offset)
                 rectstate.Location = loc
-                gr.FillPie(New SolidBrush(Me.StateBackColor), rectstate, 0, 360)
+                Using bb As New SolidBrush(Me.StateBackColor)
+                    gr.FillPie(bb, rectstate, 0, 360)
+                End Using
                 Using stringformat As New StringFormat
                     stringformat.Alignment = StringAlignment.Center
                     stringformat.LineAlignment = StringAlignment.Center

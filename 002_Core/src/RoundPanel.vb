@@ -48,7 +48,8 @@ Public Partial Class RoundPanel
     ''' </summary>
     Public Property HeadFont As Font
         Get
-            Return Me._headft
+            ' Until a head font is set, the head text uses the panel's own Font.
+            Return If(Me._headft, Me.Font)
         End Get
         Set(ByVal value As Font)
             Me._headft = value
@@ -158,7 +159,11 @@ Public Partial Class RoundPanel
         MyBase.OnSizeChanged(e)
         ' The Region clips the control to the rounded shape. It is rebuilt on every resize because
         ' the path depends on the client size.
-        Me.Region = New Region(Me.GetRoundedRectPath(Me.ClientRectangle, Me.Round))
+        Dim old As Region = Me.Region
+        Using gp As GraphicsPath = Me.GetRoundedRectPath(Me.ClientRectangle, Me.Round)
+            Me.Region = New Region(gp)
+        End Using
+        If old IsNot Nothing Then old.Dispose()
     End Sub
 
     Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
@@ -203,8 +208,8 @@ Public Partial Class RoundPanel
         End If
         ' The 2-pixel pen is centered on the path edge. The outer half lies outside the client
         ' area and the Region, so about 1 pixel of border shows.
-        Using p As Pen = New Pen(BorderColor, 2)
-            e.Graphics.DrawPath(p, Me.GetRoundedRectPath(Me.ClientRectangle, Me.Round))
+        Using p As Pen = New Pen(BorderColor, 2), gp As GraphicsPath = Me.GetRoundedRectPath(Me.ClientRectangle, Me.Round)
+            e.Graphics.DrawPath(p, gp)
         End Using
     End Sub
 

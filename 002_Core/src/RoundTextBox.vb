@@ -92,6 +92,7 @@ Public Class RoundTextBox
         ' 22, text box 14 and Round 8 give padding 4 on every side. Each side is at least 1 so the
         ' box never covers the border line.
         Me.Padding = New Padding(System.Math.Max(1, Round \ 2), System.Math.Max(1, topm), System.Math.Max(1, Round \ 2), System.Math.Max(1, topm))
+        ro.Dispose()
     End Sub
 
     Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
@@ -101,7 +102,9 @@ Public Class RoundTextBox
         ' stays visible.
         Dim rect As New Rectangle(0, 0, Width - 1, Height - 1)
         Using ro As System.Drawing.Drawing2D.GraphicsPath = RanderHelper.GetRoundedRectPath(rect, Round)
-            e.Graphics.FillPath(New SolidBrush(BackColor), ro)
+            Using bb As New SolidBrush(BackColor)
+                e.Graphics.FillPath(bb, ro)
+            End Using
             Using b As New Pen(BorderColor, 1)
                 e.Graphics.DrawPath(b, ro)
             End Using

@@ -107,12 +107,13 @@ Partial Public Class SelectNumber
     End Sub
     Protected Overrides Sub OnMouseMove(ByVal e As System.Windows.Forms.MouseEventArgs)
         MyBase.OnMouseMove(e)
+        Dim lastP As Point = MouseP
         MouseP = e.Location
-        ' Repaints only when the pointer is over cells 1 to 17 other than 11. The header never
-        ' gets a hover redraw.
+        ' Repaints only when the pointer is over, or has just left, cells 1 to 17 other than 11.
+        ' The header never gets a hover redraw.
         For i As Integer = 1 To 17
             If i <> 11 Then
-                If rect(i).Contains(MouseP) Then
+                If rect(i).Contains(MouseP) OrElse rect(i).Contains(lastP) Then
                     Invalidate()
                     Return
                 End If
@@ -365,6 +366,8 @@ Partial Public Class SelectNumber
                             bmp = My.Resources.btnsmall_n
                         End If
                         g.DrawImage(bmp, rect(i), New Rectangle(0, 0, bmp.Width, bmp.Height), GraphicsUnit.Pixel)
+                        ' Each resource read makes a new bitmap, so it is let go once drawn.
+                        bmp.Dispose()
                         If rect(i).Contains(MouseP) Then
                             ' A translucent white overlay (alpha 50) marks the hovered cell.
                             Using b As New SolidBrush(Color.FromArgb(50, 255, 255, 255))
@@ -373,11 +376,14 @@ Partial Public Class SelectNumber
                         End If
                     Else
                         If i > 0 And i < 11 Then
+                            Dim ball As Bitmap
                             If CheckValue(i - 1) Then
-                                g.DrawImage(My.Resources.qiu_red, rect(i), New Rectangle(0, 0, My.Resources.qiu_red.Width, My.Resources.qiu_red.Height), GraphicsUnit.Pixel)
+                                ball = My.Resources.qiu_red
                             Else
-                                g.DrawImage(My.Resources.qiu_yellow, rect(i), New Rectangle(0, 0, My.Resources.qiu_yellow.Width, My.Resources.qiu_yellow.Height), GraphicsUnit.Pixel)
+                                ball = My.Resources.qiu_yellow
                             End If
+                            g.DrawImage(ball, rect(i), New Rectangle(0, 0, ball.Width, ball.Height), GraphicsUnit.Pixel)
+                            ball.Dispose()
                             If rect(i).Contains(MouseP) Then
                                 Using b As New SolidBrush(Color.FromArgb(50, 255, 255, 255))
                                     FillRoundRectangle(g, b, rect(i), _Radius)
@@ -441,6 +447,7 @@ Partial Public Class SelectNumber
 
                     g.DrawString(txt, f, b, tox, toy)
                 End Using
+                f.Dispose()
             End If
 
         Next

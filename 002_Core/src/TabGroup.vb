@@ -283,11 +283,14 @@ Public ReadOnly Property Controls As Control.ControlCollection
         ' so it is recomputed here.
         If Me.Width <= 0 Or Me.Height <= 0 Then
         Else
-            Dim gp As GraphicsPath = RanderHelper.GetRoundedRectPath(Me.ClientRectangle, Round)
+            Dim old As Region = Me.Region
+            Using gp As GraphicsPath = RanderHelper.GetRoundedRectPath(Me.ClientRectangle, Round)
 
-            titleRect = GetTitleRect()
-            ' The Region clips the control to the rounded outline, with corner size Round.
-            Me.Region = New Region(gp)
+                titleRect = GetTitleRect()
+                ' The Region clips the control to the rounded outline, with corner size Round.
+                Me.Region = New Region(gp)
+            End Using
+            If old IsNot Nothing Then old.Dispose()
         End If
     End Sub
 

@@ -45,6 +45,7 @@ Partial Public Class WaterTextBox
             sb = New StringBuilder
             sb.Append(value)
             SelectedLenght = 0
+            SelectedIndex = Math.Min(SelectedIndex, sb.Length)
             Invalidate()
             RaiseEvent TextChanged(Me, Nothing)
 
@@ -189,11 +190,13 @@ Partial Public Class WaterTextBox
 
             ' The highlight uses rectLst as built by the previous paint, because the rectangles
             ' are rebuilt only further down. It is filled before the text so the text draws over
-            ' it.
-            If Focused AndAlso SelectedLenght > 0 AndAlso rectLst.Count > 0 Then
+            ' it. While the text has grown past those rectangles, it waits for the next paint.
+            If Focused AndAlso SelectedLenght > 0 AndAlso rectLst.Count > 0 AndAlso SelectedIndex + SelectedLenght <= rectLst.Count Then
 
-                gr.FillRectangle(New SolidBrush(SelectedColor), New Rectangle(rectLst(SelectedIndex).Location,
-                                                                              New Size(rectLst(SelectedIndex + SelectedLenght - 1).Right - rectLst(SelectedIndex).X + 1, Height)))
+                Using b As New SolidBrush(SelectedColor)
+                    gr.FillRectangle(b, New Rectangle(rectLst(SelectedIndex).Location,
+                                                      New Size(rectLst(SelectedIndex + SelectedLenght - 1).Right - rectLst(SelectedIndex).X + 1, Height)))
+                End Using
 
             End If
             TextRenderer.DrawText(gr, s, Font, New Point(LeftPadding, CInt(Height - wh.Height) \ 2), ForeColor)
@@ -284,10 +287,11 @@ Partial Public Class WaterTextBox
                 m.Result = CType(1, IntPtr)
                 Return
             Case &H100
-                ' These key-downs go to the same integer handler, where 46 deletes forward, 37
-                ' moves left and 39 moves right.
+                ' These key-downs go to the same integer handler as negative codes, where -46
+                ' deletes forward, -37 moves left and -39 moves right, apart from the typed
+                ' characters ".", "%" and "'", which arrive as WM_CHAR 46, 37 and 39.
                 If (m.WParam = CType(&H2E, IntPtr)) Or (m.WParam = CType(&H25, IntPtr)) Or (m.WParam = CType(&H27, IntPtr)) Then
-                    AddStr(CType(m.WParam, IntPtr).ToInt32)
+                    AddStr(-CType(m.WParam, IntPtr).ToInt32)
                     m.Result = CType(1, IntPtr)
                 End If
             Case Else
@@ -349,13 +353,14 @@ Partial Public Class WaterTextBox
             SelectedIndex = sb.Length
         End If
         Invalidate()
+        RaiseEvent TextChanged(Me, Nothing)
 
     End Sub
 
     Private Sub AddStr(p1 As Integer)
         Select Case p1
 
-            Case 46
+            Case -46
                 If SelectedLenght > 0 Then
                     sb.Remove(SelectedIndex, SelectedLenght)
                 Else
@@ -379,7 +384,7 @@ Partial Public Class WaterTextBox
                 RaiseEvent TextChanged(Me, Nothing)
 
             ' With a selection, Left collapses it to its start and Right jumps to its end.
-            Case 37
+            Case -37
                 If SelectedLenght > 0 Then
                 Else
                     If SelectedIndex > 0 Then
@@ -389,7 +394,7 @@ Partial Public Class WaterTextBox
                 SelectedLenght = 0
                 drawLine = True
 
-            Case 39
+            Case -39
                 If SelectedLenght > 0 Then
                     SelectedIndex += SelectedLenght
                     If SelectedIndex > Text.Length Then
@@ -445,19 +450,23 @@ Partial Public Class WaterTextBox
     End Sub
     ''' <summary>
     ''' The clipboard is written first, so if SetText throws, the selected text stays in the box.
+    ''' A masked box, like a password box, copies and cuts nothing.
     ''' </summary>
     Private Sub Cut()
+        If Not String.IsNullOrEmpty(PasswordChar) Then Return
         Dim temp As String = SelectedText
         Try
             My.Computer.Clipboard.SetText(temp)
             sb.Remove(SelectedIndex, SelectedLenght)
             SelectedLenght = 0
             Invalidate()
+            RaiseEvent TextChanged(Me, Nothing)
         Catch ex As Exception
 
         End Try
     End Sub
     Private Sub Copy()
+        If Not String.IsNullOrEmpty(PasswordChar) Then Return
         Dim temp As String = SelectedText
         Try
             My.Computer.Clipboard.SetText(temp)

@@ -10,10 +10,13 @@ Public Class myDataObject
     Const E_POINTER As UInt32 = &H80004003UL ' Invalid pointer 
     Const E_NOTIMPL As UInt32 = &H80004001UL ' Not implemented 
     Const E_FAIL As UInt32 = &H80004005UL
+    Const DV_E_FORMATETC As UInt32 = &H80040064UL ' Invalid FORMATETC structure
 #Region "Implementation of IDataObject"
     Public Function GetData(ByRef pFormatetc As FORMATETC, ByRef pMedium As STGMEDIUM) As UInt32 Implements IDataObject.GetData
         Dim hBitmap As IntPtr
-        ' Every call creates a new GDI bitmap handle, whatever format was requested.
+        ' Only a bitmap in a GDI handle is offered; any other format or medium is refused.
+        If pFormatetc.cfFormat <> CLIPFORMAT.CF_BITMAP OrElse (pFormatetc.tymed And TYMED.TYMED_GDI) = 0 Then Return DV_E_FORMATETC
+        ' Every call creates a new GDI bitmap handle.
         hBitmap = mBitmap.GetHbitmap()
         pMedium.tymed = TYMED.TYMED_GDI
         pMedium.unionmember = hBitmap
@@ -64,7 +67,9 @@ Public Class myDataObject
         Try
             ' If the load fails, the exception is swallowed and both the previous bitmap and the
             ' previous format stay in place. The format is filled in only after a successful load.
+            Dim old As System.Drawing.Bitmap = mBitmap
             mBitmap = System.Drawing.Bitmap.FromFile(strFilename, True)
+            old.Dispose()
             mpFormatetc.cfFormat = CLIPFORMAT.CF_BITMAP
             mpFormatetc.ptd = IntPtr.Zero
             mpFormatetc.dwAspect = DVASPECT.DVASPECT_CONTENT
@@ -78,7 +83,9 @@ Public Class myDataObject
         Try
             ' Drawing into a new Bitmap keeps a separate copy, so later changes to the caller's
             ' image do not reach this object.
+            Dim old As System.Drawing.Bitmap = mBitmap
             mBitmap = New System.Drawing.Bitmap(image)
+            old.Dispose()
             mpFormatetc.cfFormat = CLIPFORMAT.CF_BITMAP
             mpFormatetc.ptd = IntPtr.Zero
             mpFormatetc.dwAspect = DVASPECT.DVASPECT_CONTENT

@@ -42,8 +42,8 @@ Partial Public Class ss_Group
         End Get
         Set(ByVal Value As GroupStyle)
             _style = Value
-            ' The outline depends on Style, so BorderPath is rebuilt; OnSizeChanged ignores its
-            ' argument, so Nothing is accepted.
+            ' The outline depends on Style, so BorderPath is rebuilt; OnSizeChanged passes only a
+            ' real size change on to the base, so Nothing rebuilds the outline alone.
             OnSizeChanged(Nothing)
             Invalidate()
         End Set
@@ -64,6 +64,7 @@ Partial Public Class ss_Group
         End Get
         Set(ByVal Value As Int32)
             _round = Value
+            OnSizeChanged(Nothing)
             Invalidate()
         End Set
     End Property
@@ -75,6 +76,7 @@ Partial Public Class ss_Group
         End Get
         Set(ByVal Value As Integer)
             _headH = Value
+            OnSizeChanged(Nothing)
             Invalidate()
         End Set
     End Property
@@ -105,6 +107,8 @@ Partial Public Class ss_Group
     End Property
     Private Property HeadWidth() As Integer
     Protected Overrides Sub OnSizeChanged(ByVal e As System.EventArgs)
+        If e IsNot Nothing Then MyBase.OnSizeChanged(e)
+        If BorderPath IsNot Nothing Then BorderPath.Dispose()
         ' The rectangle is reduced by BorderWidth so the pen stroke on the right and bottom edges
         ' stays inside the control.
         Dim rec As New Rectangle(0, 0, Width - BorderWidth, Height - BorderWidth)
@@ -122,7 +126,9 @@ Partial Public Class ss_Group
     Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
         MyBase.OnPaint(e)
         e.Graphics.SmoothingMode = Drawing2D.SmoothingMode.HighQuality
-        e.Graphics.FillPath(New SolidBrush(BackColor), BorderPath)
+        Using b As New SolidBrush(BackColor)
+            e.Graphics.FillPath(b, BorderPath)
+        End Using
 
         If Not Icon Is Nothing Then
             ' The icon is centred in the header, e.g. HeadHeight 30 and IconSize 18 give a top of

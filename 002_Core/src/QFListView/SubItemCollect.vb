@@ -94,6 +94,7 @@ Public Class SubItemCollect
 
     Public Sub Clear() Implements System.Collections.IList.Clear
         owner._SubItem.Clear()
+        RaiseEvent CollectChanged()
     End Sub
 
     Public Function Contains1(value As Object) As Boolean Implements System.Collections.IList.Contains
@@ -106,7 +107,7 @@ Public Class SubItemCollect
     End Function
 
     Public Sub Insert1(index As Integer, value As Object) Implements System.Collections.IList.Insert
-        If TypeOf value Is SubItem Then owner._SubItem.Insert(index, DirectCast(value, SubItem))
+        If TypeOf value Is SubItem Then Insert(index, DirectCast(value, SubItem))
     End Sub
 
     Public ReadOnly Property IsFixedSize As Boolean Implements System.Collections.IList.IsFixedSize
@@ -155,11 +156,12 @@ Public Class SubItemCollect
         End Set
     End Property
     Public Sub Remove1(value As Object) Implements System.Collections.IList.Remove
-        owner._SubItem.Remove(DirectCast(value, SubItem))
+        Remove(DirectCast(value, SubItem))
     End Sub
 
     Public Sub RemoveAt(index As Integer) Implements System.Collections.IList.RemoveAt
         owner._SubItem.RemoveAt(index)
+        RaiseEvent CollectChanged()
     End Sub
 End Class
 End Namespace

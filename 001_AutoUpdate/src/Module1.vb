@@ -19,9 +19,9 @@ Module Module1
 
     Sub AutoUpdate(ByVal Order As String, ByVal KillName As String)
         Dim rootPath As String = My.Application.Info.DirectoryPath
-        For Each tmpfile As String In My.Computer.FileSystem.GetFiles(Application.StartupPath, FileIO.SearchOption.SearchTopLevelOnly, "*.exe")
-            tmpfile = Path.GetFileNameWithoutExtension(tmpfile)
-            If tmpfile.IndexOf(My.Application.Info.AssemblyName) = -1 Then KillName += tmpfile
+        For Each exeName As String In My.Computer.FileSystem.GetFiles(Application.StartupPath, FileIO.SearchOption.SearchTopLevelOnly, "*.exe")
+            exeName = Path.GetFileNameWithoutExtension(exeName)
+            If exeName.IndexOf(My.Application.Info.AssemblyName) = -1 Then KillName += exeName
         Next
 
         ' Progress balloons show only for exactly "-r". Error balloons show for any non-empty
@@ -49,14 +49,14 @@ Module Module1
 
             If Order = "-r" Then Form1.NotifyIcon1.ShowBalloonTip(5000, "更新进度", "替换更新文件", ToolTipIcon.Info)
 
-            For Each tmpfile2 As String In My.Computer.FileSystem.GetFiles(rootPath & "\update", FileIO.SearchOption.SearchTopLevelOnly)
+            For Each updateFile As String In My.Computer.FileSystem.GetFiles(rootPath & "\update", FileIO.SearchOption.SearchTopLevelOnly)
                 i = 0
                 ' Each item gets at most three attempts, 500 ms apart. Success sets i to 0 and
                 ' ends the loop. After the third failure the item is skipped and the next one is
                 ' tried.
                 Do
                     Try
-                        My.Computer.FileSystem.MoveFile(tmpfile2, tmpfile2.Replace(Path.DirectorySeparatorChar & "update" & Path.DirectorySeparatorChar, Path.DirectorySeparatorChar), True)
+                        My.Computer.FileSystem.MoveFile(updateFile, updateFile.Replace(Path.DirectorySeparatorChar & "update" & Path.DirectorySeparatorChar, Path.DirectorySeparatorChar), True)
                         i = 0
                     Catch ex As Exception
                         Thread.Sleep(500)
@@ -95,10 +95,10 @@ Module Module1
                 Form1.NotifyIcon1.ShowBalloonTip(5000, "更新进度", "处理更改...", ToolTipIcon.Info)
                 Thread.Sleep(500)
             End If
-            For Each tmpfile4 As String In My.Computer.FileSystem.GetFiles(rootPath, FileIO.SearchOption.SearchTopLevelOnly, "*.exe")
-                Dim o As FileVersionInfo = FileVersionInfo.GetVersionInfo(tmpfile4)
-                If o.InternalName = "神圣计划.exe" Or o.InternalName = "少女计划客户端.exe" Or o.InternalName = "神圣计划客户端.exe" Then
-                    FList.Add(o)
+            For Each exeFile As String In My.Computer.FileSystem.GetFiles(rootPath, FileIO.SearchOption.SearchTopLevelOnly, "*.exe")
+                Dim info As FileVersionInfo = FileVersionInfo.GetVersionInfo(exeFile)
+                If info.InternalName = "神圣计划.exe" Or info.InternalName = "少女计划客户端.exe" Or info.InternalName = "神圣计划客户端.exe" Then
+                    FList.Add(info)
                 End If
 
             Next
@@ -125,34 +125,34 @@ Module Module1
 
                 Try
                     If Order = "-r" Then Form1.NotifyIcon1.ShowBalloonTip(5000, "更新进度", "处理更改...", ToolTipIcon.Info)
-                    Dim Paat As String = Shortcut.GetDeskTopPath()
+                    Dim linkFolder As String = Shortcut.GetDeskTopPath()
                     ' The desktop is searched at depth 1, top level only. The later folders use
                     ' depth 2, which recurses through every subfolder because deep is passed on
                     ' unchanged.
-                    Call ChangeShortCut(Paat, FList(0).FileName, 1)
+                    Call ChangeShortCut(linkFolder, FList(0).FileName, 1)
                 Catch ex As Exception
 
                 End Try
 
                 Try
                     If Order = "-r" Then Form1.NotifyIcon1.ShowBalloonTip(5000, "更新进度", "处理更改...", ToolTipIcon.Info)
-                    Dim Paat As String = Shortcut.SHGetFolderPath(25)
-                    Call ChangeShortCut(Paat, FList(0).FileName, 2)
+                    Dim linkFolder As String = Shortcut.SHGetFolderPath(Environment.SpecialFolder.CommonDesktopDirectory)
+                    Call ChangeShortCut(linkFolder, FList(0).FileName, 2)
                 Catch ex As Exception
 
                 End Try
                 Try
                     If Order = "-r" Then Form1.NotifyIcon1.ShowBalloonTip(5000, "更新进度", "处理更改...", ToolTipIcon.Info)
-                    Dim Paat As String = Shortcut.SHGetFolderPath(23)
-                    Call ChangeShortCut(Paat, FList(0).FileName, 2)
+                    Dim linkFolder As String = Shortcut.SHGetFolderPath(Environment.SpecialFolder.CommonPrograms)
+                    Call ChangeShortCut(linkFolder, FList(0).FileName, 2)
 
                 Catch ex As Exception
 
                 End Try
                 Try
                     If Order = "-r" Then Form1.NotifyIcon1.ShowBalloonTip(5000, "更新进度", "处理更改...", ToolTipIcon.Info)
-                    Dim Paat As String = Shortcut.SHGetFolderPath(22)
-                    Call ChangeShortCut(Paat, FList(0).FileName, 2)
+                    Dim linkFolder As String = Shortcut.SHGetFolderPath(Environment.SpecialFolder.CommonStartMenu)
+                    Call ChangeShortCut(linkFolder, FList(0).FileName, 2)
 
                 Catch ex As Exception
 
@@ -182,10 +182,10 @@ Module Module1
 
 
 
-    Sub ChangeShortCut(ByVal tmp As String, ByVal fullname As String, ByVal deep As Integer)
+    Sub ChangeShortCut(ByVal folder As String, ByVal fullname As String, ByVal deep As Integer)
         Try
-            For Each l1 As String In My.Computer.FileSystem.GetFiles(tmp, FileIO.SearchOption.SearchTopLevelOnly, "*.lnk")
-                Dim Lnk As New ShellLink(l1)
+            For Each lnkFile As String In My.Computer.FileSystem.GetFiles(folder, FileIO.SearchOption.SearchTopLevelOnly, "*.lnk")
+                Dim Lnk As New ShellLink(lnkFile)
                 If Lnk.ExecuteFile.ToLower.EndsWith("少女计划客户端.exe") OrElse Lnk.ExecuteFile.ToLower.EndsWith("神圣计划客户端.exe") OrElse Lnk.ExecuteFile.ToLower.EndsWith("神圣计划.exe") Then
                     ' The comparison is case-insensitive, so a link is saved only when its target
                     ' really differs.
@@ -194,7 +194,7 @@ Module Module1
                         Lnk.Save()
                     End If
                     Try
-                        If My.Computer.FileSystem.GetName(l1) <> "神圣计划.lnk" Then My.Computer.FileSystem.RenameFile(l1, "神圣计划.lnk")
+                        If My.Computer.FileSystem.GetName(lnkFile) <> "神圣计划.lnk" Then My.Computer.FileSystem.RenameFile(lnkFile, "神圣计划.lnk")
                     Catch ex As Exception
                         '快捷方式被占用
                     End Try
@@ -207,8 +207,8 @@ Module Module1
 
         If deep > 1 Then
             Try
-                For Each l2 As String In Directory.GetDirectories(tmp)
-                    ChangeShortCut(l2, fullname, deep)
+                For Each subFolder As String In Directory.GetDirectories(folder)
+                    ChangeShortCut(subFolder, fullname, deep)
                 Next
             Catch ex As Exception
 

@@ -4,9 +4,8 @@ Public Class MoNi
     Protected Overrides ReadOnly Property CreateParams() As CreateParams
         Get
             Dim Result As CreateParams = MyBase.CreateParams
-            ' 33554432 is 0x02000000. Only that bit is cleared, and every other style bit from the
-            ' base class is kept.
-            Result.Style = Result.Style And (Not 33554432)
+            ' Clears WS_CLIPCHILDREN only, and every other style bit from the base class is kept.
+            Result.Style = Result.Style And (Not &H2000000)
             Return Result
         End Get
     End Property
@@ -52,17 +51,7 @@ Public Class MoNi
         ''' before bei. For example, a 后三复式 entry gives "1#1|2|3#1#2#4".
         ''' </summary>
         Public Overrides Function ToString() As String
-            Dim str() As String = New String(8) {}
-            str(0) = CInt(btp).ToString
-            str(1) = "#"
-            str(2) = Content
-            str(3) = "#"
-            str(4) = num
-            str(5) = "#"
-            str(6) = bei
-            str(7) = "#"
-            str(8) = points
-            Return String.Concat(str)
+            Return CInt(btp) & "#" & Content & "#" & num & "#" & bei & "#" & points
         End Function
     End Structure
     ''' <summary>
@@ -88,7 +77,7 @@ Public Class MoNi
     ''' Rebuilds the sub-type tabs for the chosen play family. Tabs are cleared first, so an invalid
     ''' index leaves tbContent empty.
     ''' </summary>
-    Private Sub MyTabcontrol1_SelectedIndexChanged(ByVal sender As System.Object, ByVal index As Integer) Handles tbType.SelectedIndexChanged
+    Private Sub tbType_SelectedIndexChanged(ByVal sender As System.Object, ByVal index As Integer) Handles tbType.SelectedIndexChanged
         tbContent.Tabs.Clear()
 
         If tbType.Tabs.Count <= 0 OrElse tbType.Tabs.Count <= tbType.SelectTabIndex Then Exit Sub
@@ -456,7 +445,6 @@ Public Class MoNi
     ''' </summary>
     Public Sub AddContent(ByVal nm As String, ByVal content As String)
         Dim ni As New NumberInfo()
-        Dim strNameOrBelong() As String = New String(4) {}
         ni.Name = nm
         ' The play-type name with "CQ" prefixed must match a BettingType member exactly. Otherwise
         ' Enum.Parse throws ArgumentException. This holds for every tab text added in the
@@ -726,17 +714,16 @@ Public Class MoNi
     End Sub
 
     Private Sub btnSelectNum_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        Dim s() As CurrBettingInfo
         Dim sl As New List(Of CurrBettingInfo)
         Dim row As DataGridViewRow
         For Each row In dgv.Rows
-            Dim s2 As New CurrBettingInfo()
-            s2.btp = CType([Enum].Parse(GetType(BettingType), (row.Cells(0).Value)), BettingType)
-            s2.Content = row.Cells(1).Value
-            s2.num = Val(row.Cells(2).Value)
-            s2.points = Val(row.Cells(3).Value)
-            s2.bei = Convert.ToInt32(nudBei.Value)
-            If s2.points > 0 Then sl.Add(s2)
+            Dim bet As New CurrBettingInfo()
+            bet.btp = CType([Enum].Parse(GetType(BettingType), (row.Cells(0).Value)), BettingType)
+            bet.Content = row.Cells(1).Value
+            bet.num = Val(row.Cells(2).Value)
+            bet.points = Val(row.Cells(3).Value)
+            bet.bei = Convert.ToInt32(nudBei.Value)
+            If bet.points > 0 Then sl.Add(bet)
         Next
 
         If sl.Count > 0 Then
@@ -754,16 +741,16 @@ Public Class MoNi
         Dim ns As List(Of CurrBettingInfo) = New List(Of CurrBettingInfo)
         Try
             For Each row As DataGridViewRow In dgv.Rows
-                Dim s2 As New CurrBettingInfo()
+                Dim bet As New CurrBettingInfo()
                 Dim nf As NumberInfo
                 nf = row.Tag
                 ' Name is stored without the prefix, so "CQ" is added back before parsing.
-                s2.btp = CType([Enum].Parse(GetType(BettingType), "CQ" & nf.Name), BettingType)
-                s2.Content = nf.Number
-                s2.num = nf.Total
-                s2.points = nf.Price
-                s2.bei = nf.Bei
-                If s2.points > 0 Then ns.Add(s2)
+                bet.btp = CType([Enum].Parse(GetType(BettingType), "CQ" & nf.Name), BettingType)
+                bet.Content = nf.Number
+                bet.num = nf.Total
+                bet.points = nf.Price
+                bet.bei = nf.Bei
+                If bet.points > 0 Then ns.Add(bet)
             Next
         Catch ex As Exception
 
@@ -771,7 +758,7 @@ Public Class MoNi
         Return ns.ToArray
     End Function
 
-    Private Sub lv_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dgv.SelectionChanged
+    Private Sub dgv_SelectionChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dgv.SelectionChanged
         Try
             If dgv.SelectedRows.Count > 0 Then
                 Dim row As DataGridViewRow = dgv.SelectedRows(0)

@@ -10,12 +10,11 @@ Public Class RanderHelper
         ' half of it. For rect 100x50 and radius 20, each arc fits a 20x20 box with a curve of 10.
         Dim gp As GraphicsPath = New GraphicsPath
         If radius > 0 Then
-            Dim r2 As Integer = radius
-            Dim ir As Rectangle = New Rectangle(rect.Location, New Size(r2, r2))
+            Dim ir As Rectangle = New Rectangle(rect.Location, New Size(radius, radius))
             gp.AddArc(ir, 180, 90)
-            ir.X = (rect.Right - r2)
+            ir.X = (rect.Right - radius)
             gp.AddArc(ir, 270, 90)
-            ir.Y = (rect.Bottom - r2)
+            ir.Y = (rect.Bottom - radius)
             gp.AddArc(ir, 0, 90)
             ir.X = rect.Left
             gp.AddArc(ir, 90, 90)
@@ -47,35 +46,29 @@ Public Class RanderHelper
         Select Case style
             Case RoundStyle.None
                 path.AddRectangle(rect)
-                Exit Select
             Case RoundStyle.All
                 path.AddArc(rect.X, rect.Y, radius, radius, 180, 90)
                 path.AddArc(rect.Right - radius - cal, rect.Y, radius, radius, 270, 90)
                 path.AddArc(rect.Right - radius - cal, rect.Bottom - radius - cal, radius, radius, 0, 90)
                 path.AddArc(rect.X, rect.Bottom - radius - cal, radius, radius, 90, 90)
-                Exit Select
             Case RoundStyle.Left
                 ' Only the named side gets arcs. The line covers the opposite side, and
                 ' CloseFigure joins the remaining straight edges.
                 path.AddArc(rect.X, rect.Y, radius, radius, 180, 90)
                 path.AddLine(rect.Right - cal, rect.Y, rect.Right - cal, rect.Bottom - cal)
                 path.AddArc(rect.X, rect.Bottom - radius - cal, radius, radius, 90, 90)
-                Exit Select
             Case RoundStyle.Right
                 path.AddArc(rect.Right - radius - cal, rect.Y, radius, radius, 270, 90)
                 path.AddArc(rect.Right - radius - cal, rect.Bottom - radius - cal, radius, radius, 0, 90)
                 path.AddLine(rect.X, rect.Bottom - cal, rect.X, rect.Y)
-                Exit Select
             Case RoundStyle.Top
                 path.AddArc(rect.X, rect.Y, radius, radius, 180, 90)
                 path.AddArc(rect.Right - radius - cal, rect.Y, radius, radius, 270, 90)
                 path.AddLine(rect.Right - cal, rect.Bottom - cal, rect.X, rect.Bottom - cal)
-                Exit Select
             Case RoundStyle.Bottom
                 path.AddArc(rect.Right - radius - cal, rect.Bottom - radius - cal, radius, radius, 0, 90)
                 path.AddArc(rect.X, rect.Bottom - radius - cal, radius, radius, 90, 90)
                 path.AddLine(rect.X, rect.Y, rect.Right - cal, rect.Y)
-                Exit Select
         End Select
         ' The figure is closed for every style, so the path can be filled as well as stroked.
         path.CloseFigure()

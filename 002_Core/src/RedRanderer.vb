@@ -83,31 +83,22 @@ Public Class RedRanderer
         Select Case Me.Align
             Case ContentAlignment.BottomCenter
                 loc = New Point((rect.Width - Me.Size.Width) \ 2, rect.Height - Me.Size.Height)
-                Exit Select
             Case ContentAlignment.BottomLeft
                 loc = New Point(0, rect.Height - Me.Size.Height)
-                Exit Select
             Case ContentAlignment.BottomRight
                 loc = New Point(rect.Width - Me.Size.Width, rect.Height - Me.Size.Height)
-                Exit Select
             Case ContentAlignment.MiddleCenter
                 loc = New Point((rect.Width - Me.Size.Width) \ 2, (rect.Height - Me.Size.Height) \ 2)
-                Exit Select
             Case ContentAlignment.MiddleLeft
                 loc = New Point(0, (rect.Height - Me.Size.Height) \ 2)
-                Exit Select
             Case ContentAlignment.MiddleRight
                 loc = New Point(rect.Width - Me.Size.Width, (rect.Height - Me.Size.Height) \ 2)
-                Exit Select
             Case ContentAlignment.TopCenter
                 loc = New Point((rect.Width - Me.Size.Width) \ 2, 0)
-                Exit Select
             Case ContentAlignment.TopLeft
                 loc = New Point(0, 0)
-                Exit Select
             Case ContentAlignment.TopRight
                 loc = New Point(rect.Width - Me.Size.Width, 0)
-                Exit Select
         End Select
         loc.Offset(rect.Location)
         Return loc

@@ -152,54 +152,16 @@ Partial Public Class SelectNumber
         For i As Integer = 0 To 17
             If rect(i).Contains(e.Location) Then
                 Select Case i
-                    Case 1
+                    Case 1 To 10
                         ' Digit cells toggle one flag. For example, cell 4 toggles digit 3.
                         CheckValue(i - 1) = Not CheckValue(i - 1)
                         Invalidate()
-                        Exit Select
-                    Case 2
-                        CheckValue(i - 1) = Not CheckValue(i - 1)
-                        Invalidate()
-                        Exit Select
-                    Case 3
-                        CheckValue(i - 1) = Not CheckValue(i - 1)
-                        Invalidate()
-                        Exit Select
-                    Case 4
-                        CheckValue(i - 1) = Not CheckValue(i - 1)
-                        Invalidate()
-                        Exit Select
-                    Case 5
-                        CheckValue(i - 1) = Not CheckValue(i - 1)
-                        Invalidate()
-                        Exit Select
-                    Case 6
-                        CheckValue(i - 1) = Not CheckValue(i - 1)
-                        Invalidate()
-                        Exit Select
-                    Case 7
-                        CheckValue(i - 1) = Not CheckValue(i - 1)
-                        Invalidate()
-                        Exit Select
-                    Case 8
-                        CheckValue(i - 1) = Not CheckValue(i - 1)
-                        Invalidate()
-                        Exit Select
-                    Case 9
-                        CheckValue(i - 1) = Not CheckValue(i - 1)
-                        Invalidate()
-                        Exit Select
-                    Case 10
-                        CheckValue(i - 1) = Not CheckValue(i - 1)
-                        Invalidate()
-                        Exit Select
 
                     Case 12
                         For j As Integer = 0 To 9
                             CheckValue(j) = True
                         Next
                         Invalidate()
-                        Exit Select
                     Case 13
                         ' High is 5 to 9 and low is 0 to 4. Each quick pick also clears the other
                         ' half.
@@ -210,7 +172,6 @@ Partial Public Class SelectNumber
                             CheckValue(j) = False
                         Next
                         Invalidate()
-                        Exit Select
                     Case 14
                         For j As Integer = 5 To 9
                             CheckValue(j) = False
@@ -219,7 +180,6 @@ Partial Public Class SelectNumber
                             CheckValue(j) = True
                         Next
                         Invalidate()
-                        Exit Select
                     Case 15
                         ' Selects 1, 3, 5, 7 and 9.
                         For j As Integer = 0 To 9
@@ -230,7 +190,6 @@ Partial Public Class SelectNumber
                             End If
                         Next
                         Invalidate()
-                        Exit Select
                     Case 16
                         For j As Integer = 0 To 9
                             ' Selects 0, 2, 4, 6 and 8. Zero counts as even.
@@ -241,13 +200,11 @@ Partial Public Class SelectNumber
                             End If
                         Next
                         Invalidate()
-                        Exit Select
                     Case 17
                         For j As Integer = 0 To 9
                             CheckValue(j) = False
                         Next
                         Invalidate()
-                        Exit Select
                 End Select
                 ' Raised for any hit cell, including the header and cell 11 where no flag changes.
                 RaiseEvent CheckedChange(Me, CheckValue)
@@ -398,31 +355,22 @@ Partial Public Class SelectNumber
             Select Case i
                 Case 0
                     txt = _headtext
-                    Exit Select
                 Case 1, 2, 3, 4, 5, 6, 7, 8, 9, 10
                     txt = (i - 1).ToString()
-                    Exit Select
                 Case 11
                     txt = ""
-                    Exit Select
                 Case 12
                     txt = "全"
-                    Exit Select
                 Case 13
                     txt = "大"
-                    Exit Select
                 Case 14
                     txt = "小"
-                    Exit Select
                 Case 15
                     txt = "奇"
-                    Exit Select
                 Case 16
                     txt = "偶"
-                    Exit Select
                 Case 17
                     txt = "清"
-                    Exit Select
             End Select
             ' Cell 11 and a Nothing or empty header draw no text.
             If txt <> "" Then

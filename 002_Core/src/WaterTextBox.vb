@@ -19,7 +19,7 @@ Partial Public Class WaterTextBox
     ''' </summary>
     Private downP As Point
     Private rectLst As New List(Of Rectangle)
-    Private tempIndex As Integer
+    Private anchorIndex As Integer
 
     Public Event TextChanged(sender As Object, e As EventArgs)
     Private ReadOnly Property SelectedText As String
@@ -83,13 +83,13 @@ Partial Public Class WaterTextBox
                 Dim idx As Integer = GetCharIndexFromPoint(New Point(e.X, 1))
                 Console.WriteLine(idx)
 
-                ' tempIndex is the anchor from mouse-down, and the selection grows from it in
+                ' anchorIndex is set at mouse-down, and the selection grows from it in
                 ' either direction.
-                If idx < tempIndex Then
+                If idx < anchorIndex Then
                     SelectedIndex = idx
-                    SelectedLenght = tempIndex - SelectedIndex
-                ElseIf idx > tempIndex Then
-                    SelectedIndex = tempIndex
+                    SelectedLenght = anchorIndex - SelectedIndex
+                ElseIf idx > anchorIndex Then
+                    SelectedIndex = anchorIndex
                     SelectedLenght = idx - SelectedIndex
                 Else
                     SelectedLenght = 0
@@ -116,7 +116,7 @@ Partial Public Class WaterTextBox
                 Focus()
                 SelectedIndex = Me.GetCharIndexFromPoint(e.Location)
                 SelectedLenght = 0
-                tempIndex = SelectedIndex
+                anchorIndex = SelectedIndex
                 Invalidate()
             End If
 
@@ -172,7 +172,7 @@ Partial Public Class WaterTextBox
     End Sub
     Public Sub DrawContent(gr As Graphics)
         Dim totalWidth As Single = 3.0F
-        Dim carrorLeft As Integer = -1
+        Dim caretLeft As Integer = -1
         Dim pt As Point = Point.Empty
         Dim s As String = Text.Substring(DisplayIndex)
         Dim wh As SizeF
@@ -224,24 +224,24 @@ Partial Public Class WaterTextBox
 
                 totalWidth += wh.Width
                 If i = SelectedIndex Then
-                    carrorLeft = rectLst(i).Left
+                    caretLeft = rectLst(i).Left
                 End If
             Next
         End If
         ' When the caret sits after the last character, no rectangle matched, so the caret goes
         ' one pixel past the last right edge. An empty box uses LeftPadding + 3, the same start as
         ' the first character.
-        If carrorLeft = -1 Then
+        If caretLeft = -1 Then
             If Text.Length > 0 Then
-                carrorLeft = rectLst(Text.Length - 1).Right + 1
+                caretLeft = rectLst(Text.Length - 1).Right + 1
             Else
-                carrorLeft = 3 + LeftPadding
+                caretLeft = 3 + LeftPadding
             End If
         End If
         ' Timer1 flips drawLine every 520 ms, which makes the caret blink. The caret is hidden
         ' while a range is selected.
         If Focused AndAlso drawLine AndAlso SelectedLenght = 0 Then
-            gr.DrawLine(Pens.Black, New Point(carrorLeft, 1), New Point(carrorLeft, Height - 2))
+            gr.DrawLine(Pens.Black, New Point(caretLeft, 1), New Point(caretLeft, Height - 2))
         End If
 
 
@@ -281,7 +281,7 @@ Partial Public Class WaterTextBox
             Case WM_CHAR
                 ' Backspace arrives here as code 8 and printable characters as 32 to 126. Codes
                 ' that match no case in AddStr change nothing.
-                AddStr(CType(m.WParam, IntPtr).ToInt32)
+                AddStr(m.WParam.ToInt32)
             Case &H87
                 ' The message is answered with 1 and the base handler is skipped.
                 m.Result = CType(1, IntPtr)
@@ -291,7 +291,7 @@ Partial Public Class WaterTextBox
                 ' deletes forward, -37 moves left and -39 moves right, apart from the typed
                 ' characters ".", "%" and "'", which arrive as WM_CHAR 46, 37 and 39.
                 If (m.WParam = CType(&H2E, IntPtr)) Or (m.WParam = CType(&H25, IntPtr)) Or (m.WParam = CType(&H27, IntPtr)) Then
-                    AddStr(-CType(m.WParam, IntPtr).ToInt32)
+                    AddStr(-m.WParam.ToInt32)
                     m.Result = CType(1, IntPtr)
                 End If
             Case Else
@@ -304,11 +304,11 @@ Partial Public Class WaterTextBox
     Protected Overrides Function ProcessCmdKey(ByRef msg As System.Windows.Forms.Message, keyData As System.Windows.Forms.Keys) As Boolean
 
         If ((Control.ModifierKeys And Keys.Control) = Keys.Control) Then
-            If (CType(msg.WParam, IntPtr).ToInt32 = 67) Then
+            If (msg.WParam.ToInt32 = Keys.C) Then
                 Copy()
-            ElseIf (CType(msg.WParam, IntPtr).ToInt32 = 88) Then
+            ElseIf (msg.WParam.ToInt32 = Keys.X) Then
                 Cut()
-            ElseIf (CType(msg.WParam, IntPtr).ToInt32 = 86) Then
+            ElseIf (msg.WParam.ToInt32 = Keys.V) Then
                 Paste()
             End If
         End If
@@ -357,8 +357,8 @@ Partial Public Class WaterTextBox
 
     End Sub
 
-    Private Sub AddStr(p1 As Integer)
-        Select Case p1
+    Private Sub AddStr(keyCode As Integer)
+        Select Case keyCode
 
             Case -46
                 If SelectedLenght > 0 Then
@@ -419,7 +419,7 @@ Partial Public Class WaterTextBox
                     sb.Remove(SelectedIndex, SelectedLenght)
                     SelectedLenght = 0
                 End If
-                sb.Insert(SelectedIndex, ChrW(p1))
+                sb.Insert(SelectedIndex, ChrW(keyCode))
                 SelectedIndex += 1
                 RaiseEvent TextChanged(Me, Nothing)
         End Select

@@ -138,7 +138,6 @@ Public Class MarkLabel
                 gr.DrawImage(singleLineBitmap, New Rectangle(Width - singleLineBitmap.Width, 0, singleLineBitmap.Width, singleLineBitmap.Height), New Rectangle(Point.Empty, singleLineBitmap.Size), GraphicsUnit.Pixel)
         End Select
         singleLineBitmap.Dispose()
-        singleLineBitmap = Nothing
     End Sub
     ''' <summary>
     ''' This first pass measures the whole line so that the bitmap can be sized before anything is

@@ -128,7 +128,6 @@ Public Class MyMenuRender
     End Sub
 
     Public Sub New(sy As MenuStyleConfig)
-        StyleConfig = New MenuStyleConfig()
         ' The passed object is shared, not copied, so later edits to it show on the next repaint.
         StyleConfig = sy
     End Sub

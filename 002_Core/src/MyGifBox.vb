@@ -39,11 +39,7 @@ Public Class MyGifBox : Inherits Control
 
     Public Property Image() As Image
         Get
-            If img IsNot Nothing Then
-                Return img
-            Else
-                Return Nothing
-            End If
+            Return img
         End Get
         Set(ByVal value As Image)
             StopAnimate()

@@ -11,7 +11,7 @@ Public Class ProgerssEx
     Private c1 As Color
     Private c2 As Color
     Private stp As Integer
-    Private tt As Integer
+    Private stepPixels As Integer
 
     Public Property Interval() As Integer
         Set(ByVal value As Integer)
@@ -107,14 +107,10 @@ Public Class ProgerssEx
     End Sub
 
     Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
-        Dim Canvas As Graphics
-
-        Canvas = e.Graphics
-
         If Not img2 Is Nothing Then
             ' Draws a second copy one width to the left, so the area left of sleft is never empty.
-            Canvas.DrawImage(img2, sleft, 0)
-            Canvas.DrawImage(img2, sleft - Me.Width, 0)
+            e.Graphics.DrawImage(img2, sleft, 0)
+            e.Graphics.DrawImage(img2, sleft - Me.Width, 0)
 
             ' At sleft = Width the second copy fills the whole control, so resetting to 0 gives
             ' the same picture without a jump.
@@ -153,20 +149,20 @@ Public Class ProgerssEx
         c2 = Color.FromArgb(255, 142, 35)
         ' Pixels per step unit. For example, width 300 gives 3, so StepValue 2 moves 6 px per
         ' tick. A width under 100 gives 0, and the strip stands still.
-        tt = Me.Width \ 100
+        stepPixels = Me.Width \ 100
         stp = 2
         PaintBackground(c1, c2)
     End Sub
 
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
-        sleft += stp * tt
+        sleft += stp * stepPixels
         ' A step that passes the width carries on from the same place in the next copy.
         If sleft >= Me.Width Then sleft -= Me.Width
         Invalidate()
     End Sub
 
     Private Sub ProgerssEx_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.SizeChanged
-        tt = Me.Width \ 100
+        stepPixels = Me.Width \ 100
         PaintBackground(c1, c2)
     End Sub
 End Class

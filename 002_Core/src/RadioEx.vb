@@ -92,10 +92,7 @@ Public Class RadioEx
             Dim rect As Rectangle = Me.ClientRectangle
             If rect.Contains(mpos) Then
                 e.Graphics.DrawImage(Me._mousemoveimg, Point.Empty)
-            Else
             End If
-        Else
-
         End If
     End Sub
 End Class

@@ -220,12 +220,11 @@ Public Partial Class RoundPanel
     Private Function GetRoundedRectPath(ByVal rect As Rectangle, ByVal radius As Integer) As GraphicsPath
         Dim gp As GraphicsPath = New GraphicsPath
         If radius > 0 Then
-            Dim r2 As Integer = radius
-            Dim ir As Rectangle = New Rectangle(rect.Location, New Size(r2, r2))
+            Dim ir As Rectangle = New Rectangle(rect.Location, New Size(radius, radius))
             gp.AddArc(ir, 180, 90)
-            ir.X = rect.Right - r2
+            ir.X = rect.Right - radius
             gp.AddArc(ir, 270, 90)
-            ir.Y = rect.Bottom - r2
+            ir.Y = rect.Bottom - radius
             gp.AddArc(ir, 0, 90)
             ir.X = rect.Left
             gp.AddArc(ir, 90, 90)

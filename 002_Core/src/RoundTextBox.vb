@@ -86,13 +86,11 @@ Public Class RoundTextBox
 
 
     Public Sub ResetRegion()
-        Dim ro As System.Drawing.Drawing2D.GraphicsPath = RanderHelper.GetRoundedRectPath(MyBase.ClientRectangle, Round)
         Dim topm As Integer = (Me.Height - txt.Height) \ 2
         ' The inner box is centred vertically and indented by half the radius. For example, height
         ' 22, text box 14 and Round 8 give padding 4 on every side. Each side is at least 1 so the
         ' box never covers the border line.
         Me.Padding = New Padding(System.Math.Max(1, Round \ 2), System.Math.Max(1, topm), System.Math.Max(1, Round \ 2), System.Math.Max(1, topm))
-        ro.Dispose()
     End Sub
 
     Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)

@@ -79,7 +79,6 @@ Partial Public Class TabGroup
     ''' </summary>
     Private _si As Integer = -1
     Private _titlesty As TitleStyle = Core.TitleStyle.Full
-    Dim Dpi As Decimal = Nothing
 
     ''' <summary>
     ''' 获取或设置标题是否有关闭按钮

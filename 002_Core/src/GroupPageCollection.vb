@@ -134,8 +134,8 @@ Implements System.Collections.IList
             Else
                 Throw New ArgumentException("grouppage")
             End If
-        Catch qq As Exception
-            MsgBox(qq.ToString)
+        Catch ex As Exception
+            MsgBox(ex.ToString)
         End Try
     End Sub
 

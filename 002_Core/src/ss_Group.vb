@@ -152,14 +152,14 @@ Partial Public Class ss_Group
         If radius > 0 Then
             ' Round is the size of the arc's bounding box, so the visible corner radius is half of
             ' it, e.g. Round 4 gives a 2 px radius.
-            Dim arcRectangleWidth As New Rectangle(rect.Location, New Size(radius, radius))
-            path.AddArc(arcRectangleWidth, 180, 90)
-            arcRectangleWidth.X = rect.Right - radius
-            path.AddArc(arcRectangleWidth, 270, 90)
-            arcRectangleWidth.Y = rect.Bottom - radius
-            path.AddArc(arcRectangleWidth, 0, 90)
-            arcRectangleWidth.X = rect.Left
-            path.AddArc(arcRectangleWidth, 90, 90)
+            Dim arcRect As New Rectangle(rect.Location, New Size(radius, radius))
+            path.AddArc(arcRect, 180, 90)
+            arcRect.X = rect.Right - radius
+            path.AddArc(arcRect, 270, 90)
+            arcRect.Y = rect.Bottom - radius
+            path.AddArc(arcRect, 0, 90)
+            arcRect.X = rect.Left
+            path.AddArc(arcRect, 90, 90)
             path.CloseFigure()
         Else
             path.AddRectangle(rect)
@@ -172,22 +172,22 @@ Partial Public Class ss_Group
             Dim lblSize As Size = TextRenderer.MeasureText(Text, HeadFont)
             ' The tab is the caption width plus 30 px, e.g. 60 px text gives a 90 px tab.
             HeadWidth = lblSize.Width + 30
-            Dim rect2 As New Rectangle(rect.Location, New Size(radius, radius))
-            path.AddArc(rect2, 180, 90)
-            rect2.X = HeadWidth - radius
-            path.AddArc(rect2, 270, 90)
-            rect2.X = HeadWidth
-            rect2.Y = HeadHeight - radius
+            Dim arcRect As New Rectangle(rect.Location, New Size(radius, radius))
+            path.AddArc(arcRect, 180, 90)
+            arcRect.X = HeadWidth - radius
+            path.AddArc(arcRect, 270, 90)
+            arcRect.X = HeadWidth
+            arcRect.Y = HeadHeight - radius
             ' The negative sweep draws the concave corner where the tab meets the body at
             ' HeadHeight.
-            path.AddArc(rect2, 180, -90)
-            rect2.X = rect.Right - radius
-            rect2.Y = HeadHeight
-            path.AddArc(rect2, 270, 90)
-            rect2.Y = rect.Bottom - radius
-            path.AddArc(rect2, 0, 90)
-            rect2.X = rect.Left
-            path.AddArc(rect2, 90, 90)
+            path.AddArc(arcRect, 180, -90)
+            arcRect.X = rect.Right - radius
+            arcRect.Y = HeadHeight
+            path.AddArc(arcRect, 270, 90)
+            arcRect.Y = rect.Bottom - radius
+            path.AddArc(arcRect, 0, 90)
+            arcRect.X = rect.Left
+            path.AddArc(arcRect, 90, 90)
             path.CloseFigure()
         Else
             HeadWidth = TextRenderer.MeasureText(Text, HeadFont).Width + 30

@@ -149,45 +149,45 @@ Public Class MarkLabel
         Dim rerect As New Rectangle
         Dim i As Integer
         Dim str As String
-        Dim sign As String = String.Empty
+        Dim plainRun As String = String.Empty
         Dim textSize As SizeF
         For i = 0 To Text.Length - 1
             str = Text.Substring(i, 1)
             ' A character is marked when it appears anywhere in MaskString, so the order and any
             ' repeats in MaskString make no difference.
             If MS.IndexOf(str) > -1 Then
-                If String.IsNullOrEmpty(sign) = False Then
+                If String.IsNullOrEmpty(plainRun) = False Then
                     ' Plain characters between marks are measured as one run, not one at a time.
                     ' GenericTypographic leaves out the usual padding, which keeps the measured
                     ' widths tight.
-                    textSize = gr.MeasureString(sign, Font, Point.Empty, StringFormat.GenericTypographic)
+                    textSize = gr.MeasureString(plainRun, Font, Point.Empty, StringFormat.GenericTypographic)
                     ' Width is an Integer, so each sum is rounded as it is stored. A run measuring
                     ' 14.6 wide gives 14.6 + 3 = 17.6, which is stored as 18.
                     rerect.Width += textSize.Width + 3
                     ' The height comes only from the measured text. MaskSize.Height plays no part
                     ' in it.
                     rerect.Height = Math.Max(rerect.Height, textSize.Height)
-                    sign = String.Empty
+                    plainRun = String.Empty
                 End If
                 rerect.Width += msize.Width + 2
                 textSize = gr.MeasureString(str, MaskFont, Point.Empty, StringFormat.GenericTypographic)
                 rerect.Height = Math.Max(rerect.Height, textSize.Height)
             Else
-                sign &= str
+                plainRun &= str
             End If
         Next
-        If String.IsNullOrEmpty(sign) = False Then
-            textSize = gr.MeasureString(sign, Font, Point.Empty, StringFormat.GenericTypographic)
+        If String.IsNullOrEmpty(plainRun) = False Then
+            textSize = gr.MeasureString(plainRun, Font, Point.Empty, StringFormat.GenericTypographic)
             rerect.Width += textSize.Width + 2
             rerect.Height = Math.Max(rerect.Height, textSize.Height)
         End If
         bm = New Bitmap(rerect.Width, rerect.Height)
-        Dim dth As Graphics = Graphics.FromImage(bm)
+        Dim bmGraphics As Graphics = Graphics.FromImage(bm)
         Try
-            Draw(dth, rerect)
+            Draw(bmGraphics, rerect)
         Finally
-            If dth IsNot Nothing Then
-                dth.Dispose()
+            If bmGraphics IsNot Nothing Then
+                bmGraphics.Dispose()
             End If
         End Try
         ' With AutoSize on, the control takes the measured size, and Update repaints it straight
@@ -205,25 +205,23 @@ Public Class MarkLabel
         gr.SmoothingMode = SmoothingMode.HighQuality
         gr.TextRenderingHint = TextRenderingHint.AntiAliasGridFit
         Dim str As String
-        Dim sign As String = String.Empty
+        Dim plainRun As String = String.Empty
         Dim mkrect As Rectangle
         Dim textSize As SizeF
-        Dim x, y As Single
-        x = 0
-        y = 0
-        Using brush1 As New SolidBrush(mbc)
-            Using brush2 As New SolidBrush(ForeColor)
-                Using brush3 As New SolidBrush(MaskForeColor)
+        Dim x As Single
+        Using maskBrush As New SolidBrush(mbc)
+            Using textBrush As New SolidBrush(ForeColor)
+                Using maskTextBrush As New SolidBrush(MaskForeColor)
                     x = 0
                     For i As Integer = 0 To Text.Length - 1
                         str = Text.Substring(i, 1)
                         If MS.IndexOf(str) > -1 Then
-                            If String.IsNullOrEmpty(sign) = False Then
-                                textSize = gr.MeasureString(sign, Font, Point.Empty, StringFormat.GenericTypographic)
+                            If String.IsNullOrEmpty(plainRun) = False Then
+                                textSize = gr.MeasureString(plainRun, Font, Point.Empty, StringFormat.GenericTypographic)
                                 ' The plain text is centred vertically and then raised by one
                                 ' pixel. Point takes Integers, so x is rounded here.
-                                gr.DrawString(sign, Font, brush2, New Point(x, (rerect.Height - textSize.Height) \ 2 - 1))
-                                sign = String.Empty
+                                gr.DrawString(plainRun, Font, textBrush, New Point(x, (rerect.Height - textSize.Height) \ 2 - 1))
+                                plainRun = String.Empty
                                 x += textSize.Width + 3
                             End If
                             ' The box is centred vertically and takes exactly the slot width that
@@ -232,26 +230,26 @@ Public Class MarkLabel
                             ' A Radius of 0 fills a plain square box. Any other value fills a
                             ' rounded path.
                             If Radius = 0 Then
-                                gr.FillRectangle(brush1, mkrect)
+                                gr.FillRectangle(maskBrush, mkrect)
                             Else
                                 Using pa As GraphicsPath = RanderHelper.GetRoundedRectPath(mkrect, Radius)
-                                    gr.FillPath(brush1, pa)
+                                    gr.FillPath(maskBrush, pa)
                                 End Using
                             End If
 
                             textSize = gr.MeasureString(str, MaskFont, Point.Empty, StringFormat.GenericTypographic)
                             ' The glyph is centred inside its box, with small fixed nudges to the
                             ' left and upward.
-                            gr.DrawString(str, MaskFont, brush3, New PointF(x + (msize.Width - textSize.Width - 1) / 2 - 2, (rerect.Height - textSize.Height - 1) / 2 - 1))
+                            gr.DrawString(str, MaskFont, maskTextBrush, New PointF(x + (msize.Width - textSize.Width - 1) / 2 - 2, (rerect.Height - textSize.Height - 1) / 2 - 1))
                             x += msize.Width + 2
                         Else
-                            sign &= str
+                            plainRun &= str
                         End If
                     Next
-                    If String.IsNullOrEmpty(sign) = False Then
-                        textSize = gr.MeasureString(sign, Font, Point.Empty, StringFormat.GenericTypographic)
-                        gr.DrawString(sign, Font, brush2, New Point(x, (rerect.Height - textSize.Height) \ 2 - 1))
-                        sign = String.Empty
+                    If String.IsNullOrEmpty(plainRun) = False Then
+                        textSize = gr.MeasureString(plainRun, Font, Point.Empty, StringFormat.GenericTypographic)
+                        gr.DrawString(plainRun, Font, textBrush, New Point(x, (rerect.Height - textSize.Height) \ 2 - 1))
+                        plainRun = String.Empty
                         x += textSize.Width + 3
                     End If
                 End Using

@@ -3,7 +3,7 @@ Imports System.IO
 Module Module1
 
     Sub main()
-        Dim output As String = Command()
+        Dim commandLine As String = Command()
         Dim args() As String = Environment.GetCommandLineArgs
         ' With two or more arguments, the first is the order and the second the process names to
         ' kill. Otherwise the whole raw command line is the order, prefixed with "-", so "r"
@@ -11,8 +11,8 @@ Module Module1
         If args.Length > 2 Then
             Call AutoUpdate(args(1), args(2))
         Else
-            If output.StartsWith("-") = False Then output = "-" & output
-            Call AutoUpdate(output, "")
+            If commandLine.StartsWith("-") = False Then commandLine = "-" & commandLine
+            Call AutoUpdate(commandLine, "")
         End If
 
     End Sub
